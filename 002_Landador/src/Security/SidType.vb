@@ -1,0 +1,20 @@
+Namespace Security
+    ''' <summary>
+    ''' Tipi di SID.
+    ''' </summary>
+    Public Enum SidType As Byte
+        ''' <summary>
+        ''' These numbers match Win32_Account SIDType values, and GetLocalAccounts filters on them.
+        ''' </summary>
+        Internal = 0
+        User = 1
+        [Group] = 2
+        Domain = 3
+        [Alias] = 4
+        KnownGroup = 5
+        Account = 6
+        Invalid = 7
+        Unknown = 8
+        Computer = 9
+    End Enum
+End Namespace
