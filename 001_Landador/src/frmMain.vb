@@ -358,7 +358,7 @@ Class frmMain
 
                 Console.SetOut(sw)
 
-                Configuration.Install.ManagedInstallerClass.InstallHelper(New String() {Setting.ServiceFilePath})
+                System.Configuration.Install.ManagedInstallerClass.InstallHelper(New String() {Setting.ServiceFilePath})
 
                 Console.SetOut(saveOut)
                 sw.Flush()
@@ -393,7 +393,7 @@ Class frmMain
 
                 Console.SetOut(sw)
 
-                Configuration.Install.ManagedInstallerClass.InstallHelper(New String() {"/u", Setting.ServiceFilePath})
+                System.Configuration.Install.ManagedInstallerClass.InstallHelper(New String() {"/u", Setting.ServiceFilePath})
 
                 Console.SetOut(saveOut)
                 sw.Flush()
