@@ -469,10 +469,11 @@ Class frmMain
         End With
         Dim cf As New System.ServiceModel.DuplexChannelFactory(Of Communication.IServiceChannel)(Me.mInstanceContext, tcpB, addr)
 
-        Me.mClientChannel = cf.CreateChannel
-        Me.mChannel = Me.mClientChannel
-
         Try
+            ' Mono's duplex channel connects when it is created, so a refused connection surfaces here.
+            Me.mClientChannel = cf.CreateChannel
+            Me.mChannel = Me.mClientChannel
+
             Me.mClientChannel.Connect()
             ServiceLogger.WriteInfo(Risorse.Testi.InitConnectionOK.FormatWith(Setting.Server), True)
 

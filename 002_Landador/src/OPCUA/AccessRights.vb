@@ -22,5 +22,15 @@ Namespace OPCUA
         ''' The node is accessible for reading and writing.
         ''' </summary>
         ReadOrWrite = Read Or Write
+
+        ''' <summary>
+        ''' Same as Read, under the SDK's access-level name.
+        ''' </summary>
+        CurrentRead = Opc.Ua.AccessLevels.CurrentRead
+
+        ''' <summary>
+        ''' Same as ReadOrWrite, under the SDK's access-level name.
+        ''' </summary>
+        CurrentReadOrWrite = Opc.Ua.AccessLevels.CurrentReadOrWrite
     End Enum
 End Namespace

@@ -16,5 +16,13 @@ Namespace Security
         Invalid = 7
         Unknown = 8
         Computer = 9
+        ''' <summary>
+        ''' Internal server user (same value as Internal).
+        ''' </summary>
+        None = 0
+        ''' <summary>
+        ''' Well-known group (same value as KnownGroup).
+        ''' </summary>
+        WellKnownGroup = 5
     End Enum
 End Namespace
