@@ -41,6 +41,24 @@ Class InstallationCode
     End Property
 
     ''' <summary>
+    ''' The code of this machine for the application appId (8 characters) and version: application
+    ''' ID, hardware ID (CRC32 of the disk serial on a PC, of the CPU ID elsewhere, as
+    ''' LicenzaSW.Register checks it), platform with major version, minor version.
+    ''' </summary>
+    Public Sub New(ByVal appId As String, ByVal majorVersion As Integer, ByVal minorVersion As Integer)
+        Dim crcObj As New CRC32
+        mComputerType = HardwareInfo.GetComputerType
+        crcObj.ComputeHash(Text.Encoding.ASCII.GetBytes(If(mComputerType = HardwareInfo.Platforms.PC,
+                                                           HardwareInfo.GetHDSerialNumber2(), HardwareInfo.GetCpuID()).Trim))
+        mApplicationID = appId
+        mHardwareID = crcObj.CRC32.ToString("X8")
+        mMajorVersion = majorVersion
+        mMinorVersion = minorVersion
+        mCodice = Base32.StringToBytes(appId & mHardwareID).Concat({CByte((mComputerType << 4) Or majorVersion), CByte(minorVersion)}).ToArray()
+        mInstallationCodeString = Base32.InserisciSeparatore(Base32.BytesToBase32(mCodice))
+    End Sub
+
+    ''' <summary>
     ''' Decodes a Base32 code with its separators removed. An empty or blank string, or a decode
     ''' that yields Nothing, leaves mCodice Nothing, both IDs empty and both versions at -1.
     ''' </summary>

@@ -176,7 +176,7 @@ Friend MustInherit Class LandadorAppBase
   ''' </summary>
   Public ReadOnly Property IsService() As Boolean
     Get
-      Return Not System.Environment.UserInteractive
+      Return Not modMain.IsUserInteractive()
     End Get
   End Property
 

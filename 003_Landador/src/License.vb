@@ -154,6 +154,11 @@ Class License
     End Function
 
 
+    ''' <summary>
+    ''' Whether the registration reminder is to be shown; the registration dialog clears it.
+    ''' </summary>
+    Public Property ShowNag As Boolean = True
+
     Public Function Option1LicenseIsOK() As Boolean
         If (LicenzaOK()) Then
             ' Reads the option from whichever licence is active after LicenzaOK, which may have

@@ -64,7 +64,7 @@ Friend Class LicenzaMx
             Return mPunti
         End Get
     End Property
-    Public ReadOnly Property Options(ByVal i As Integer) As Boolean
+    Default Public ReadOnly Property Options(ByVal i As Integer) As Boolean
         Get
             If i < 0 Then i = 0
             If i > NUM_OPTIONS - 1 Then i = NUM_OPTIONS - 1

@@ -86,7 +86,7 @@ Friend Class LicenzaSW
         End Get
     End Property
 
-    Public ReadOnly Property Options(ByVal i As Integer) As Boolean
+    Default Public ReadOnly Property Options(ByVal i As Integer) As Boolean
         Get
             If i < 0 Then i = 0
             If i > NUM_OPTIONS - 1 Then i = NUM_OPTIONS - 1

@@ -81,9 +81,18 @@ Module modMain
         Return False
     End Function
 
+    ''' <summary>
+    ''' Environment.UserInteractive, except on Mono, where that is always False: there mono-service
+    ''' runs the program in an AppDomain of its own, and any other start runs in the default one.
+    ''' </summary>
+    Friend Function IsUserInteractive() As Boolean
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return System.Environment.UserInteractive
+        Return AppDomain.CurrentDomain.IsDefaultAppDomain()
+    End Function
+
     Public Sub Main()
         ' A non-interactive session means the process runs as a Windows service.
-        If System.Environment.UserInteractive Then
+        If IsUserInteractive() Then
 
             If Not isProcessCommandLine() Then
                 Try

@@ -58,8 +58,8 @@ Namespace C1.Win.C1FlexGrid
         Private mSelecting, mInit, mUpdating, mShowV, mShowH, mEditing As Boolean
         Private mEditRow, mEditCol As Integer
         Private WithEvents mEditor As New CellEditor With {.Visible = False, .BorderStyle = System.Windows.Forms.BorderStyle.None}
-        Private WithEvents mVsb As New VBar
-        Private WithEvents mHsb As New HBar
+        Private WithEvents mVsb As New VBar With {.Visible = False}
+        Private WithEvents mHsb As New HBar With {.Visible = False}
 
         Public Sub New()
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or
@@ -445,14 +445,11 @@ Namespace C1.Win.C1FlexGrid
             End Try
             Invalidate()
         End Sub
-        ' An unneeded bar is moved out of sight rather than hidden: Mono leaves the area of a hidden
-        ' scroll bar unpainted.
         Private Shared Sub SetBar(bar As ScrollBar, show As Boolean, bounds As Rectangle, max As Integer, large As Integer, value As Integer)
             bar.Value = 0
             bar.Maximum = max : bar.LargeChange = Math.Max(1, large) : bar.SmallChange = 1
             bar.Value = Math.Min(value, max)
-            If Not show Then bounds.Location = New Point(-bounds.Width - 100, -bounds.Height - 100)
-            bar.Bounds = bounds
+            bar.Bounds = bounds : bar.Visible = show
         End Sub
 
         Private Sub Bar_Scroll(sender As Object, e As EventArgs) Handles mVsb.ValueChanged, mHsb.ValueChanged

@@ -188,6 +188,16 @@ Namespace Driver
         ReadOnly Property IsWritable() As Boolean
 
         ''' <summary>
+        ''' Path of the tag in the OPC UA address space.
+        ''' </summary>
+        ReadOnly Property ItemID() As String
+
+        ''' <summary>
+        ''' Handle of the tag in the OPC UA server; 0 while it has none.
+        ''' </summary>
+        Property Handle() As Integer
+
+        ''' <summary>
         ''' Valore della variabile.
         ''' </summary>
         ''' <remarks>Il tipodati di questa proprietà è Objecty perchè non viene chiamato il Set di una variabile. Esso è Private e permette di effettuare alre operazoni e notificattioni.</remarks>

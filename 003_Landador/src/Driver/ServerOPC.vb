@@ -328,16 +328,16 @@ Public Class ServerOPC : Implements IDisposable
         ' configurazione file di trace
         config.TraceConfiguration = New TraceConfiguration
         With config.TraceConfiguration
-            .OutputFilePath = LandadorApplication.FileLogUA
+            .OutputFilePath = modMain.LandadorApplication.FileLogUA
             .DeleteOnLoad = setting.ServerConfig.DeleteTraceOnLoad
             .TraceMasks = setting.ServerConfig.TraceMasks
         End With
 
-        config.SaveToFile(LandadorApplication.FileConfigUA)
+        config.SaveToFile(modMain.LandadorApplication.FileConfigUA)
 
         Dim applicazioneConfig As Opc.Ua.ApplicationConfiguration = Nothing
         Try
-            applicazioneConfig = Await Opc.Ua.ApplicationConfiguration.LoadAsync(New IO.FileInfo(LandadorApplication.FileConfigUA), ApplicationType.Server, Nothing, True, Nothing, Nothing).ConfigureAwait(False)
+            applicazioneConfig = Await Opc.Ua.ApplicationConfiguration.LoadAsync(New IO.FileInfo(modMain.LandadorApplication.FileConfigUA), ApplicationType.Server, Nothing, True, Nothing, Nothing).ConfigureAwait(False)
             Landador.OPCUA.Configuration.ApplicationInstance.FixupAppConfig(applicazioneConfig)
         Catch ex As Exception
             logger.WriteError("Could not load configuration file: " & ex.Message, True)

@@ -69,7 +69,7 @@ Public Class VarInternal
         End Set
     End Property
 
-    Friend Property Handle As Integer
+    Friend Property Handle As Integer Implements IVariable.Handle
         Get
             Return mHandle
         End Get
@@ -100,7 +100,7 @@ Public Class VarInternal
 
     End Property
 
-    Friend ReadOnly Property ItemID() As String
+    Friend ReadOnly Property ItemID() As String Implements IVariable.ItemID
         Get
             ' A root keeps its own name, with no parent prefix.
             If mIsRoot Then
@@ -141,14 +141,14 @@ Public Class VarInternal
     Public ReadOnly Property Datatype As ProtocolDataType
         Get
             'nb qui riconverte il tipo di dato in base a quello che contiene nella sorgente dati
-            Dim dt = LandadorApplication.GetDataType(mValue)
+            Dim dt = modMain.LandadorApplication.GetDataType(mValue)
             Return dt
         End Get
     End Property
     Public ReadOnly Property TipoDatiToString As String Implements IVariable.TipoDatiToString
         Get
             'nb qui riconverte il tipo di dato in base a quello che contiene nella sorgente dati
-            Dim dt = LandadorApplication.GetDataType(mValue)
+            Dim dt = modMain.LandadorApplication.GetDataType(mValue)
             Return dt.ToString
         End Get
     End Property

@@ -59,7 +59,7 @@ Namespace Driver
 
         Private mHandle As Integer
 
-        Property Handle As Integer
+        Property Handle As Integer Implements IVariable.Handle
             Get
                 Return mHandle
             End Get
@@ -83,7 +83,7 @@ Namespace Driver
             End Get
         End Property
 
-        ReadOnly Property ItemID As String
+        ReadOnly Property ItemID As String Implements IVariable.ItemID
             Get
                 With mModbusVar
                     ' Tag address as slave.area.variable, e.g. "Slave1.Holding.Speed".

@@ -30,6 +30,8 @@ Partial Friend Class frmMain
 
     Private mIsColumnResizing As Boolean 'Resizing gerarchie
 
+    Private mTimeRefresh As Date 'Ultimo aggiornamento della griglia variabili
+
     Private mImgVariableMap As Hashtable
 
     Private Const MAX_FILE_RECENTI As Integer = 20

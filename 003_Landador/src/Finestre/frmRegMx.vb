@@ -94,7 +94,7 @@ Friend Class frmRegMx
                 ' state lands beside another option's name.
                 For i = 0 To 3
                     If AssemblyVersion.OptionEnabled(i) Then
-                        If .Item(i) Then
+                        If .Options(i) Then
                             mLblOpzione(c).Text = Risorse.TestiComuni.Abilitato
                         Else
                             mLblOpzione(c).Text = Risorse.TestiComuni.Disabilitato

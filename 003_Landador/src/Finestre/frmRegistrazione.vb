@@ -159,7 +159,7 @@ Friend Class frmRegistrazione
                 Dim i As Integer
                 For i = 0 To 3
                     If AssemblyVersion.OptionEnabled(i) Then
-                        If .Opzione(i) Then
+                        If .Options(i) Then
                             mLblOpzione(contOpzioni).Text = Risorse.TestiComuni.Abilitato
                         Else
                             mLblOpzione(contOpzioni).Text = Risorse.TestiComuni.Disabilitato

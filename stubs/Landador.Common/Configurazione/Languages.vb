@@ -1,5 +1,5 @@
 ' Working replacement for the maker's Landador.Common library (language setting), written from its callers.
-Namespace Configurazione
+Namespace Global.Landador
 
     ''' <summary>Language of the service/program settings (XML and WCF).</summary>
     Public Enum Languages
