@@ -38,13 +38,13 @@ Friend Class LandadorApplication
     End Property
 
     ''' <summary>
-    ''' Reads the field, not the property, so the simulation must already exist. The base
-    ''' application starts before the simulation, and stopApplication undoes them in reverse
-    ''' order.
+    ''' Reads the property, so the simulation is created here when no window did it before (the
+    ''' service path). The base application starts before the simulation, and stopApplication
+    ''' undoes them in reverse order.
     ''' </summary>
     Protected Overrides Sub startApplication()
         MyBase.startApplication()
-        mSimulazione.StartSimulation()
+        Simulazione.StartSimulation()
     End Sub
 
     Protected Overrides Sub stopApplication()

@@ -189,7 +189,7 @@ Friend Module Base32
         'la lunghezza deve essere multipla di 5 incluso il separatore
         If (str.Length + 1) Mod 5 = 0 Then
             'Calcola la lunghezza della stringa risultante
-            Dim l As Integer = (str.Length + 1) \ 5 * 4
+            Dim l As Integer = ((str.Length + 1) \ 5) * 4
 
             Dim sp As String = String.Join("", str.Split("-"))
             If sp.Length = l Then

@@ -57,6 +57,7 @@ Namespace C1.Win.C1FlexGrid
         Private mHeaderDown As Integer = -1
         Private mSelecting, mInit, mUpdating, mShowV, mShowH, mEditing As Boolean
         Private mEditRow, mEditCol As Integer
+        Private mEditItem As Object
         Private WithEvents mEditor As New CellEditor With {.Visible = False, .BorderStyle = System.Windows.Forms.BorderStyle.None}
         Private WithEvents mVsb As New VBar With {.Visible = False}
         Private WithEvents mHsb As New HBar With {.Visible = False}
@@ -337,7 +338,8 @@ Namespace C1.Win.C1FlexGrid
 
         ' Keeps cursor and anchor on existing rows after the data or the columns changed.
         Private Sub DataChanged(reset As Boolean)
-            If mEditing Then EndEdit(False)
+            ' A refresh that keeps the edited item on its row (live values) leaves the editor open.
+            If mEditing AndAlso RowItem(mEditRow) IsNot mEditItem Then EndEdit(False)
             If reset Then mGlyphCol = -1
             Dim f = mRows.Fixed, last = mRows.Count - 1
             If last < f Then
@@ -622,6 +624,11 @@ Namespace C1.Win.C1FlexGrid
             Return MyBase.IsInputKey(keyData)
         End Function
 
+        ' Typed characters start editing (OnKeyPress): they are never the form's menu mnemonics.
+        Protected Overrides Function IsInputChar(charCode As Char) As Boolean
+            Return True
+        End Function
+
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
             MyBase.OnKeyDown(e)
             If e.Handled Then Return
@@ -760,7 +767,7 @@ Namespace C1.Win.C1FlexGrid
             EnsureVisible(mRow, mCol)
             Dim rc = CellRect(mRow, mCol)
             If rc.IsEmpty Then Return
-            mEditRow = mRow : mEditCol = mCol : mEditing = True
+            mEditRow = mRow : mEditCol = mCol : mEditing = True : mEditItem = RowItem(mRow)
             mEditor.Font = Font
             mEditor.Bounds = New Rectangle(rc.X + 2, rc.Y + (rc.Height - mEditor.PreferredHeight) \ 2, rc.Width - 4, mEditor.PreferredHeight)
             mEditor.Text = If(text, If(CellValue(mRow, mCol), "").ToString)
@@ -779,7 +786,11 @@ Namespace C1.Win.C1FlexGrid
             If commit AndAlso RowItem(mEditRow) IsNot Nothing Then
                 Dim col = mCols(mEditCol)
                 If col.DataField = "" Then
-                    RaiseEvent SetUnboundValue(Me, New UnboundValueEventArgs(mEditRow, mEditCol, text))
+                    Try
+                        RaiseEvent SetUnboundValue(Me, New UnboundValueEventArgs(mEditRow, mEditCol, text))
+                    Catch ex As Exception
+                        ' a text the handler refuses leaves the value unchanged, as for bound cells
+                    End Try
                 Else
                     Dim owner As Object = Nothing, pd As PropertyDescriptor = Nothing
                     Resolve(RowItem(mEditRow), col.DataField, owner, pd)

@@ -549,6 +549,7 @@ Partial Friend Class frmMain
             .Avviato = msStrumentiAvvio.Checked
             .CaricaUltimaConf = Me.msStrumentiUltimoProgetto.Checked
             .AvviaRidotto = Me.msStrumentiRidotto.Checked
+            .TopMost = Me.msStrumentiTopMost.Checked
             'Salvataggio proprietà
             .Save(mLandadorApplication.FileImpostazioni)
         End With

@@ -24,7 +24,7 @@ Partial Friend Class frmMain
 
     Private mLandadorApplication As LandadorApplication
     Private mNomeFile As String
-    Private mAppunti As ArrayList 'Elemento degli appunti o delle property
+    Private mAppunti As New ArrayList 'Elemento degli appunti o delle property
 
     Private mClicks As Integer
 
@@ -36,7 +36,7 @@ Partial Friend Class frmMain
 
     Private Const MAX_FILE_RECENTI As Integer = 20
 
-    Private mEventHandlerFileRecenti As EventHandler
+    Private mEventHandlerFileRecenti As EventHandler = AddressOf msFileRecentiClick
 
     '########################################################################################################
     '################################ VARIABILI PER SALVATAGGIO SETTING #####################################

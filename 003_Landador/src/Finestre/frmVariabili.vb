@@ -222,8 +222,8 @@ Friend Class frmVariabili
 
         ' Upper bound for the base-1 start address, derived from the area length and the element
         ' count of the type. For example, an area of length 100 with a two-element type gives 100
-        ' + 2 - 2 = 100.
-        Dim MaxRegister As Integer = mMemoryArea.Length + 2 - numElem
+        ' + 1 - 2 = 99.
+        Dim MaxRegister As Integer = mMemoryArea.Length + 1 - numElem
 
         Dim Max As Integer
 

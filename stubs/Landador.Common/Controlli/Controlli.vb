@@ -11,6 +11,17 @@ Namespace Controlli
 
     Public Class TreeViewEx
         Inherits TreeView
+
+        ''' <summary>As TreeView's, but Nothing once the selected node has left the tree (Mono keeps a removed child node selected).</summary>
+        Public Shadows Property SelectedNode As TreeNode
+            Get
+                Dim n As TreeNode = MyBase.SelectedNode
+                Return If(n IsNot Nothing AndAlso n.TreeView Is Me, n, Nothing)
+            End Get
+            Set(value As TreeNode)
+                MyBase.SelectedNode = value
+            End Set
+        End Property
     End Class
 
     Public Class NumericUpDownEx

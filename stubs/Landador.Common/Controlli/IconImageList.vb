@@ -4,8 +4,8 @@ Imports System.ComponentModel
 Namespace Controlli
 
     ''' <summary>
-    ''' Shared 16x16 icon list. Any key asked for that the list does not hold gets a blank
-    ''' placeholder icon under that key, so every named image exists.
+    ''' Shared 16x16 icon list. Any key asked for that the list does not hold gets a placeholder
+    ''' icon (a grey square with the key's first letter) under that key, so every named image exists.
     ''' Extender: "ImageList" (assigns the list to buttons, tab controls, tree views, tool strips ...)
     ''' and "ImageKeyTSI" (image of a ToolStripItem by key).
     ''' </summary>
@@ -40,8 +40,9 @@ Namespace Controlli
             Dim c As Control = TryCast(target, Control)
             If value AndAlso c IsNot Nothing Then
                 addKeys(c)
-                ' The designers give keys after this call: complete them when the control is shown.
+                ' The designers and forms give keys after this call: complete them when the control is shown or redrawn.
                 AddHandler c.HandleCreated, Sub(s, e) addKeys(DirectCast(s, Control))
+                AddHandler c.Invalidated, Sub(s, e) addKeys(DirectCast(s, Control))
             End If
         End Sub
 
@@ -64,8 +65,19 @@ Namespace Controlli
 
         Private Sub ensureKey(key As String)
             If String.IsNullOrEmpty(key) OrElse ImageList.Images.ContainsKey(key) Then Return
-            ImageList.Images.Add(key, New Bitmap(16, 16, Imaging.PixelFormat.Format32bppArgb))
+            ImageList.Images.Add(key, placeholder(key))
         End Sub
+
+        ''' <summary>Placeholder, not art: a light grey square with a darker border and the key's first letter.</summary>
+        Private Shared Function placeholder(key As String) As Bitmap
+            Dim b As New Bitmap(16, 16, Imaging.PixelFormat.Format32bppArgb)
+            Using g As Graphics = Graphics.FromImage(b), f As New Font(FontFamily.GenericSansSerif, 8.0F, FontStyle.Bold, GraphicsUnit.Pixel)
+                g.FillRectangle(Brushes.Gainsboro, 1, 1, 14, 14)
+                g.DrawRectangle(Pens.DimGray, 1, 1, 13, 13)
+                g.DrawString(key.Substring(0, 1).ToUpperInvariant(), f, Brushes.DimGray, New RectangleF(1, 1, 14, 14), New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center})
+            End Using
+            Return b
+        End Function
 
         Private Sub addKeys(c As Control)
             If TypeOf c Is ButtonBase Then ensureKey(DirectCast(c, ButtonBase).ImageKey)

@@ -49,6 +49,16 @@ Namespace Controlli
             End Set
         End Property
 
+        ''' <summary>Mono leaves hidden the page that moves up to the selected index when the selected page is removed: select it again.</summary>
+        Protected Overrides Sub OnControlRemoved(e As ControlEventArgs)
+            MyBase.OnControlRemoved(e)
+            Dim i As Integer = SelectedIndex
+            If IsHandleCreated AndAlso i >= 0 AndAlso i < TabCount Then
+                SelectedIndex = -1
+                SelectedIndex = i
+            End If
+        End Sub
+
         Protected Overrides Sub OnDrawItem(e As DrawItemEventArgs)
             If e.Index < 0 OrElse e.Index >= TabPages.Count Then Return
             Dim tp As TabPage = TabPages(e.Index)

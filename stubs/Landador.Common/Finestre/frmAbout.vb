@@ -16,7 +16,7 @@ Namespace Finestre
         Public Property Copyright As String
         ''' <summary>True adds the "by Landador" line.</summary>
         Public Property ByLandador As Boolean = True
-        ''' <summary>Path of an RTF file (licence terms) shown in the text box when it exists.</summary>
+        ''' <summary>Path of an RTF file (licence terms) shown in the text box when it exists; a relative name is in the program folder.</summary>
         Public Property FileInfo As String
 
         Private ReadOnly mIt As Boolean = Threading.Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName = "it"
@@ -63,11 +63,12 @@ Namespace Finestre
             lblBy.Visible = ByLandador
             lnkWeb.Text = Web
             lnkEmail.Text = Email
-            If Not String.IsNullOrEmpty(FileInfo) AndAlso File.Exists(FileInfo) Then
+            Dim f As String = If(String.IsNullOrEmpty(FileInfo), Nothing, Path.Combine(Configurazione.App.Directory, FileInfo))
+            If f IsNot Nothing AndAlso File.Exists(f) Then
                 Try
-                    rtb.LoadFile(FileInfo, RichTextBoxStreamType.RichText)
+                    rtb.LoadFile(f, RichTextBoxStreamType.RichText)
                 Catch
-                    rtb.Text = File.ReadAllText(FileInfo)
+                    rtb.Text = File.ReadAllText(f)
                 End Try
             Else
                 rtb.Visible = False

@@ -11,13 +11,21 @@ Namespace McLog
         Private ReadOnly chkAutoscroll As New CheckBox With {.Dock = DockStyle.Bottom, .Checked = True, .Visible = False, .Height = 22}
 
         Public Sub New()
-            Dim it As Boolean = Threading.Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName = "it"
-            lv.Columns.Add(If(it, "Data/Ora", "Date/Time"), 150)
-            lv.Columns.Add(If(it, "Tipo", "Type"), 90)
-            lv.Columns.Add(If(it, "Messaggio", "Message"), 600)
+            lv.Columns.Add("", 150)
+            lv.Columns.Add("", 90)
+            lv.Columns.Add("", 600)
+            SetTexts()
             chkAutoscroll.Text = "Autoscroll"
             Controls.Add(lv)
             Controls.Add(chkAutoscroll)
+        End Sub
+
+        ''' <summary>Column captions in the current UI language; CultureManager calls it again on a language switch.</summary>
+        Friend Sub SetTexts()
+            Dim it As Boolean = Threading.Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName = "it"
+            lv.Columns(0).Text = If(it, "Data/Ora", "Date/Time")
+            lv.Columns(1).Text = If(it, "Tipo", "Type")
+            lv.Columns(2).Text = If(it, "Messaggio", "Message")
         End Sub
 
         ''' <summary>Shows the "Autoscroll" check box (checked: the newest entry is kept in view).</summary>

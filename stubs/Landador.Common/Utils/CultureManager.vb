@@ -100,6 +100,9 @@ Namespace Utils
                     p?.SetValue(target, text, Nothing)
                 End If
             Next
+            For Each lc As McLog.LoggerControl In objects.Values.OfType(Of McLog.LoggerControl)()
+                lc.SetTexts()
+            Next
         End Sub
 
     End Class

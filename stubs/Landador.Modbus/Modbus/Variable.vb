@@ -34,8 +34,17 @@ Namespace Modbus
         Public Property DataType As ModbusSlaveDataType = ModbusSlaveDataType.B_1
         ''' <summary>1-based start element within the area.</summary>
         Public Property AddressBase1 As UShort = 1US
-        ''' <summary>Bit (0-15) within the register for bit types in register areas.</summary>
+        Private mBit As Integer
+
+        ''' <summary>Bit (0-15) within the register for bit types in register areas; a value outside is brought into that range (the dialog gives -1 while its bit list is hidden).</summary>
         Public Property Bit As Integer
+            Get
+                Return mBit
+            End Get
+            Set(value As Integer)
+                mBit = Math.Max(0, Math.Min(15, value))
+            End Set
+        End Property
         ''' <summary>Characters of a string type, elements of an array type (1 for the others).</summary>
         Public Property Length As Integer = 1
         Public Property IsWritable As Boolean = True
@@ -69,7 +78,7 @@ Namespace Modbus
         Public ReadOnly Property NumElements As Integer
             Get
                 Select Case kindOf
-                    Case Kind.Bit : Return If(inRegisters, (bitIndex + count + 15) \ 16, count)
+                    Case Kind.Bit : Return If(inRegisters, (mBit + count + 15) \ 16, count)
                     Case Kind.Str : Return (count + 1) \ 2
                     Case Else : Return count * wordsPer(kindOf)
                 End Select
@@ -158,7 +167,7 @@ Namespace Modbus
         Friend Function Differs(offset As Integer, old As UShort(), cur As UShort()) As Boolean
             Dim s As Integer = AddressBase1 - 1
             If kindOf = Kind.Bit AndAlso inRegisters Then
-                For b As Integer = bitIndex To bitIndex + count - 1
+                For b As Integer = mBit To mBit + count - 1
                     Dim i As Integer = s + b \ 16 - offset
                     If i >= 0 AndAlso i < old.Length AndAlso (((old(i) Xor cur(i)) >> (b Mod 16)) And 1) <> 0 Then Return True
                 Next
@@ -230,12 +239,6 @@ Namespace Modbus
             End Get
         End Property
 
-        Private ReadOnly Property bitIndex As Integer
-            Get
-                Return Math.Max(0, Math.Min(15, Bit))
-            End Get
-        End Property
-
         Private ReadOnly Property inRegisters As Boolean
             Get
                 Return MemoryArea Is Nothing OrElse MemoryArea.IsRegisterArea
@@ -262,7 +265,7 @@ Namespace Modbus
         Private Function decode(k As Kind, w As UShort(), i As Integer) As Object
             If k = Kind.Bit Then
                 If Not inRegisters Then Return w(i) <> 0
-                Dim b As Integer = bitIndex + i
+                Dim b As Integer = mBit + i
                 Return ((w(b \ 16) >> (b Mod 16)) And 1) <> 0
             End If
             Dim n As Integer = wordsPer(k)
@@ -288,7 +291,7 @@ Namespace Modbus
             If k = Kind.Bit Then
                 Dim bitOn As Boolean = toBoolean(o)
                 If Not inRegisters Then w(i) = If(bitOn, 1US, 0US) : Return
-                Dim b As Integer = bitIndex + i
+                Dim b As Integer = mBit + i
                 Dim mask As Integer = 1 << (b Mod 16)
                 w(b \ 16) = CUShort(If(bitOn, w(b \ 16) Or mask, w(b \ 16) And Not mask))
                 Return

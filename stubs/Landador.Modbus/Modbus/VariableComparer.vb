@@ -14,7 +14,8 @@ Namespace Modbus
 
         Public Shared ReadOnly Property [Default] As New VariableComparer
 
-        Private mType As ComparerType = ComparerType.Name
+        ' No key yet, so the first SortBy sorts ascending, as the grid does on its first click.
+        Private mType As ComparerType = CType(-1, ComparerType)
 
         Public ReadOnly Property IsAscending As Boolean = True
 

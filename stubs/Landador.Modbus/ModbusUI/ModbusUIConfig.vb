@@ -19,12 +19,13 @@ Public NotInheritable Class ModbusUIConfig
         For i As Integer = 0 To nomi.Length - 1
             Definition.ElencoTipoDati.AddRow(i, nomi(i), elementi(i))
         Next
-        ' bit areas: single bits and bit arrays; register areas: everything else
+        ' bit areas: single bits and bit arrays; register areas: everything else. B_1, the default type
+        ' of a new variable, fits every area (in a register: its bit Bit).
         For Each area As DataModel In {DataModel.Coils, DataModel.DiscreteInputs, DataModel.InputRegisters, DataModel.HoldingRegisters}
             Dim registri As Boolean = area >= DataModel.InputRegisters
             For Each t As ModbusSlaveDataType In [Enum].GetValues(GetType(ModbusSlaveDataType))
                 Dim bit As Boolean = t = ModbusSlaveDataType.B_1 OrElse t = ModbusSlaveDataType.ArrayBit
-                If bit <> registri Then Definition.TipoDati.AddRow(ModbusUILib.DriverPLC.Custom, area, t)
+                If bit <> registri OrElse t = ModbusSlaveDataType.B_1 Then Definition.TipoDati.AddRow(ModbusUILib.DriverPLC.Custom, area, t)
             Next
         Next
         mConstantsLoc = caricaCostanti()

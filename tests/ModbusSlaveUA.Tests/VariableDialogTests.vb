@@ -1,0 +1,116 @@
+Imports System.Windows.Forms
+Imports Landador.Finestre
+Imports Landador.Modbus
+Imports Landador.ModbusUI
+
+''' <summary>003's variable dialog (frmVariabili) as the main window opens it: Add > Variable and Edit > Properties.</summary>
+<Collection("003 edit windows")>
+Public Class VariableDialogTests
+    Implements IDisposable
+
+    Private ReadOnly mLogFile As String = Path.GetTempFileName()
+    Private ReadOnly mApp As LandadorApplication = EditWindow.NewApplication(mLogFile)
+    Private ReadOnly mMain As frmMain = EditWindow.NewWindow(mApp)
+    Private ReadOnly mHR As MemoryArea
+
+    Public Sub New()
+        EditWindow.Build(mMain)
+        Dim node = mMain.TV.Nodes(0).Nodes(0)
+        mHR = CType(node, NodoMemoryArea).MemoryArea
+        mMain.TV.SelectedNode = node
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mMain.Dispose()
+        File.Delete(mLogFile)
+    End Sub
+
+    ''' <summary>Runs open (which shows the dialog modally) and hands the dialog, once shown, to answer.</summary>
+    Private Sub Dialog(open As Action, answer As Action(Of frmVariabili))
+        Dim failure As Exception = Nothing
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim dlg = Application.OpenForms.OfType(Of frmVariabili)().FirstOrDefault()
+                               If dlg Is Nothing OrElse Not dlg.Visible Then Return
+                               t.Stop()
+                               Try
+                                   answer(dlg)
+                               Catch ex As Exception
+                                   failure = ex
+                                   dlg.Close()
+                               End Try
+                           End Sub
+        t.Start()
+        open()
+        t.Dispose()
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    <Fact>
+    Public Sub NewVariableNeedsAFreeValidNameAndTakesOnlyTheAreasTypesAndAddresses()
+        Dialog(Sub() mMain.msAddVariabile.PerformClick(),
+               Sub(dlg)
+                   Dim tipi = dlg.cmbTipoDati.Items.Cast(Of Object).Select(Function(i) dlg.cmbTipoDati.GetItemText(i)).ToArray()
+                   Assert.Contains("INT32", tipi)
+                   Assert.DoesNotContain("BIT[]", tipi)
+                   Assert.Equal(ModbusSlaveDataType.B_1, dlg.cmbTipoDati.SelectedValue)
+                   Dim ok = dlg.NavigationBar.btnOK
+                   Assert.False(ok.Enabled)
+                   For Each refused In {"Intero", "due parole", New String("x"c, 33)}
+                       dlg.txtNome.Text = refused
+                       Assert.False(ok.Enabled, refused)
+                   Next
+                   dlg.txtNome.Text = "Nuovo"
+                   Assert.True(ok.Enabled)
+                   ' the last start address keeps the whole variable inside the 20 registers
+                   dlg.cmbTipoDati.SelectedValue = ModbusSlaveDataType.INT32
+                   Assert.Equal({1D, 19D}, {dlg.txtIndirizzo.Minimum, dlg.txtIndirizzo.Maximum})
+                   Assert.False(dlg.txtLunghezza.Enabled)
+                   Assert.False(dlg.cmbBit.Visible)
+                   dlg.cmbTipoDati.SelectedValue = ModbusSlaveDataType.B_2
+                   Assert.Equal(20D, dlg.txtIndirizzo.Maximum)
+                   Assert.True(dlg.cmbBit.Visible And dlg.cmbBit.Enabled)
+                   dlg.cmbTipoDati.SelectedValue = ModbusSlaveDataType.StringLeft2
+                   Assert.True(dlg.txtLunghezza.Enabled)
+                   Assert.False(dlg.cmbBit.Enabled)
+                   dlg.cmbTipoDati.SelectedValue = ModbusSlaveDataType.INT32
+                   dlg.txtIndirizzo.Value = 19
+                   dlg.chkWritable.Checked = False
+                   dlg.txtDescrizione.Text = "Contatore"
+                   ok.PerformClick()
+               End Sub)
+        Dim v = mHR.Variables.Last()
+        Assert.Equal({"Nuovo", "INT32", "19", "False", "Contatore"}, {v.Name, v.DataType.ToString, v.AddressBase1.ToString, v.IsWritable.ToString, v.Description})
+        Assert.Same(mHR, v.MemoryArea)
+        Assert.Equal(4, mMain.grdVariabili.Rows.Count - mMain.grdVariabili.Rows.Fixed)
+        Assert.True(mApp.Modificato)
+    End Sub
+
+    <Fact>
+    Public Sub PropertiesPageThroughTheAreaApplyingValidChangesAndCancelKeepsTheRest()
+        mMain.ActiveControl = mMain.grdVariabili
+        mMain.grdVariabili.Row = 1
+        Dialog(Sub() EditWindow.Click(mMain, mMain.msEditProprietà),
+               Sub(dlg)
+                   Dim nav = dlg.NavigationBar
+                   Assert.Equal("Intero", dlg.txtNome.Text)
+                   Assert.False(nav.btnPrevious.Enabled)
+                   Assert.False(nav.btnApply.Enabled)
+                   dlg.txtDescrizione.Text = "primo"
+                   Assert.True(nav.btnApply.Enabled)
+                   nav.btnNext.PerformClick()
+                   Assert.Equal("Reale", dlg.txtNome.Text)
+                   ' a name of another variable of the area stops paging and applying
+                   dlg.txtNome.Text = "Testo"
+                   Assert.False(nav.btnNext.Enabled Or nav.btnApply.Enabled Or nav.btnOK.Enabled)
+                   dlg.txtNome.Text = "Reale2"
+                   nav.btnApply.PerformClick()
+                   dlg.txtDescrizione.Text = "non applicata"
+                   nav.btnCancel.PerformClick()
+               End Sub)
+        Assert.Equal({"Intero", "Reale2", "Testo"}, mHR.Variables.Select(Function(v) v.Name))
+        Assert.Equal({"primo", "", "Descr"}, mHR.Variables.Select(Function(v) v.Description))
+        Assert.Equal("Reale2", CType(mMain.grdVariabili.Rows(2).DataSource, Variable).Name)
+    End Sub
+
+End Class
