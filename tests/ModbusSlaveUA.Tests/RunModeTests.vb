@@ -127,38 +127,17 @@ Public Class RunModeTests
         End While
     End Sub
 
-    ''' <summary>One Modbus TCP request (unit 1) from a master on 127.0.0.1; returns the response PDU.</summary>
-    Private Function Request(ParamArray pdu As Byte()) As Byte()
-        Using c As New TcpClient("127.0.0.1", mPort), s = c.GetStream()
-            Dim frame = New Byte() {0, 1, 0, 0, 0, CByte(pdu.Length + 1), 1}.Concat(pdu).ToArray()
-            s.Write(frame, 0, frame.Length)
-            Dim head = ReadFull(s, 7)
-            Return ReadFull(s, head(5) - 1)
-        End Using
-    End Function
-
-    Private Shared Function ReadFull(s As NetworkStream, n As Integer) As Byte()
-        Dim b(n - 1) As Byte, got = 0
-        While got < n
-            Dim k = s.Read(b, got, n - got)
-            If k = 0 Then Throw New IOException("closed")
-            got += k
-        End While
-        Return b
-    End Function
-
     Private Function ReadRegisters(address As Integer, count As Integer) As UShort()
-        Dim r = Request(3, 0, CByte(address), 0, CByte(count))
-        Return Enumerable.Range(0, count).Select(Function(i) CUShort(r(2 + 2 * i) * 256 + r(3 + 2 * i))).ToArray()
+        Return Registers(mPort, 3, address, count).Select(Function(v) CUShort(v)).ToArray()
     End Function
 
     Private Sub WriteRegister(address As Integer, value As UShort)
-        Assert.Equal(6, Request(6, 0, CByte(address), CByte(value >> 8), CByte(value And &HFF))(0))
+        Assert.Equal(6, Request(mPort, 6, address, value)(0))
     End Sub
 
     Private Function Refused() As Boolean
         Try
-            Request(3, 0, 0, 0, 1)
+            Request(mPort, 3, 0, 1)
             Return False
         Catch ex As SocketException
             Return True

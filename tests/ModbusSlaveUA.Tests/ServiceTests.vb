@@ -150,25 +150,6 @@ Partial Public Class ServiceSide
         Loop
     End Sub
 
-    ''' <summary>One Modbus TCP request (unit 1) from a master on 127.0.0.1; returns the response PDU.</summary>
-    Private Function Request(fc As Byte, address As Integer, value As Integer) As Byte()
-        Using c As New TcpClient("127.0.0.1", Port) With {.ReceiveTimeout = 5000}
-            Dim s = c.GetStream()
-            Dim req As Byte() = {0, 1, 0, 0, 0, 6, 1, fc, CByte(address >> 8), CByte(address And 255), CByte(value >> 8), CByte(value And 255)}
-            s.Write(req, 0, req.Length)
-            Dim buf(259) As Byte, n As Integer
-            Do
-                n += s.Read(buf, n, buf.Length - n)
-            Loop Until n >= 6 AndAlso n >= 6 + buf(5)
-            Return buf.Skip(7).Take(buf(5) - 1).ToArray()
-        End Using
-    End Function
-
-    Private Function Registers(fc As Byte, address As Integer, count As Integer) As Integer()
-        Dim r = Request(fc, address, count)
-        Return Enumerable.Range(0, count).Select(Function(i) r(2 + 2 * i) * 256 + r(3 + 2 * i)).ToArray()
-    End Function
-
     Private Sub StartServesTheProjectToModbusMastersAndOpcUa()
         Assert.True(App.IsService)
         Assert.True(App.Progetto.Slaves.Single().IsConnected)
@@ -179,21 +160,21 @@ Partial Public Class ServiceSide
         Assert.Equal(True, CType(nm.Find("IsRunning"), BaseVariableState).Value)
         Assert.Equal(ProjectFile, CType(nm.Find("ProjectName"), BaseVariableState).Value)
 
-        Dim hr = Registers(3, 0, 2)
+        Dim hr = Registers(Port, 3, 0, 2)
         Assert.Equal(1234, hr(0))
-        Assert.Equal({65529}, Registers(4, 100, 1))
-        WaitFor(Function() Registers(3, 1, 1)(0) <> hr(1))
+        Assert.Equal({65529}, Registers(Port, 4, 100, 1))
+        WaitFor(Function() Registers(Port, 3, 1, 1)(0) <> hr(1))
 
         ' A master's write is echoed, read back and reaches the variable's OPC UA tag.
-        Assert.Equal({6, 0, 0, 17, 215}, Request(6, 0, 4567))
-        Assert.Equal({4567}, Registers(3, 0, 1))
+        Assert.Equal({6, 0, 0, 17, 215}, Request(Port, 6, 0, 4567))
+        Assert.Equal({4567}, Registers(Port, 3, 0, 1))
         WaitFor(Function() 4567US.Equals(CType(nm.Find("Slave1.HR.Fixed"), BaseVariableState).Value))
     End Sub
 
     Private Sub WritesOutsideTheHoldingRegistersGetIllegalDataAddress()
-        Assert.Equal({&H86, 2}, Request(6, 500, 1))
-        Assert.Equal({&H86, 2}, Request(6, 100, 1))
-        Assert.Equal({&H83, 2}, Request(3, 9, 2))
+        Assert.Equal({&H86, 2}, Request(Port, 6, 500, 1))
+        Assert.Equal({&H86, 2}, Request(Port, 6, 100, 1))
+        Assert.Equal({&H83, 2}, Request(Port, 3, 9, 2))
     End Sub
 
     Private Sub MissingProjectFileGivesAnEmptyProjectAndIsLogged()
