@@ -177,6 +177,42 @@ Public Class ProjectEditTests
     End Sub
 
     <Fact>
+    Public Sub AreaDialogKeepsTheNumbersTypedWithTheKeyboardAndRefusesAnOverlap()
+        EditWindow.Build(mMain)
+        mMain.TV.SelectedNode = Slave(0)
+        Dim refused As String = Nothing
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim dlg = Application.OpenForms.OfType(Of frmMemoryArea)().FirstOrDefault()
+                               If dlg Is Nothing OrElse Not dlg.Visible Then Return
+                               t.Stop()
+                               Dim fields = dlg.Controls.OfType(Of NumericUpDown)().ToArray()
+                               Dim ok = CType(dlg.AcceptButton, Button)
+                               ' One key at a time into the field's text box, then the focus leaves it, as a click on OK does.
+                               Dim type = Sub(field As NumericUpDown, keys As String)
+                                              Dim box = field.Controls.OfType(Of TextBox)().Single()
+                                              For i = 1 To keys.Length
+                                                  box.Text = keys.Substring(0, i)
+                                              Next
+                                              GetType(UpDownBase).GetMethod("OnTextBoxLostFocus", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(field, {box, EventArgs.Empty})
+                                          End Sub
+                               type(fields(1), "64")
+                               type(fields(0), "15")
+                               refused = dlg.Controls.OfType(Of Label)().Single(Function(l) l.ForeColor = Drawing.Color.Firebrick).Text
+                               Assert.False(ok.Enabled)
+                               type(fields(0), "40")
+                               ok.PerformClick()
+                               If dlg.Visible Then dlg.Close()
+                           End Sub
+        t.Start()
+        mMain.msAddDispositivo.PerformClick()
+        t.Dispose()
+        Assert.Equal("Si sovrappone all'area 'HR'.", refused)
+        Dim ma = Slave(0).Slave.MemoryAreas.Single(Function(a) a.Name = "Area1")
+        Assert.Equal({40, 64}, {ma.StartAddress, ma.Length})
+    End Sub
+
+    <Fact>
     Public Sub GridSortsByNameAddressTypeAndValueFirstAscendingThenFlippingAndRefusesOtherColumns()
         EditWindow.Build(mMain)
         Dim vars = Area(0, 0).MemoryArea.Variables

@@ -3,7 +3,7 @@ Imports Landador.Communication
 Imports Landador.McLog
 Imports Landador.Configurazione
 
-''' <summary>The main window as modMain.Init builds it: address validation and the service's callbacks.</summary>
+''' <summary>The main window as modMain.Init builds it: address validation, the service's callbacks and the saved window place.</summary>
 Public Class MainFormTests
 
     Public Sub New()
@@ -36,6 +36,14 @@ Public Class MainFormTests
         ApplicationLogger.SendLogDelegate = Sub(str, tipo) lines.Add(str)
         handler.SendLog("application line", TipoLog.Informazioni)
         Assert.Contains("application line", lines)
+    End Sub
+
+    <Fact>
+    Public Sub SavedWindowPlaceIsKeptWhenShown()
+        Setting.SettingsFinestra = New ImpostazioniFinestra With {.Left = 60, .Top = 40, .Width = 420, .Height = 300}
+        FormMain.Show()
+        Assert.Equal(New Drawing.Rectangle(60, 40, 420, 300), FormMain.Bounds)
+        FormMain.Dispose()
     End Sub
 
 End Class

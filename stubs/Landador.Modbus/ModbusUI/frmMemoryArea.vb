@@ -61,9 +61,8 @@ Namespace ModbusUI
                 chkSalva.Enabled = nodoMA IsNot Nothing
             End If
             AddHandler cmbTipo.SelectedIndexChanged, AddressOf cmbTipo_SelectedIndexChanged
-            For Each c As Control In {txtNome, txtInizio, txtLunghezza}
-                AddHandler c.TextChanged, AddressOf valida
-            Next
+            ' The number fields are checked on ValueChanged: reading Value while the user types commits the text typed so far.
+            AddHandler txtNome.TextChanged, AddressOf valida
             AddHandler txtInizio.ValueChanged, AddressOf valida
             AddHandler txtLunghezza.ValueChanged, AddressOf valida
             AddHandler btnOK.Click, AddressOf btnOK_Click
