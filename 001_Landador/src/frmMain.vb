@@ -179,6 +179,9 @@ Class frmMain
 
     Protected Overrides Sub OnClosing(ByVal e As CancelEventArgs)
 
+        ' Mono's service does not see a client process that ends: the session is ended here.
+        Me.stopClientChannel()
+
         With Setting
             .SettingsServiceLog = ServiceLogger.Impostazioni
             .SettingsFinestra = Me.Impostazioni

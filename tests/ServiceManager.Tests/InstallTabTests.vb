@@ -107,10 +107,22 @@ Public Class InstallTabTests
             f.btnStopApplication.PerformClick()
             Pump(Function() f.lblStatoApplicazione.Text = Testi.ApplicationStopped)
 
-            ' Stopping the service closes the Service Manager's channel.
+            ' File > Exit while connected; the program's end drops its connection. Then a new Service Manager connects.
+            Dim oldChannel = CType(f.ClientChannel, ServiceModel.ICommunicationObject)
+            f.msFileEsci.PerformClick()
+            oldChannel.Abort()
+            f = Open()
+            f.TabControl.SelectedTab = f.tpConnect
+            Pump(Function()
+                     If f.btnConnetti.Enabled Then f.btnConnetti.PerformClick()
+                     Return f.ClientChannelConnected
+                 End Function)
+
+            ' Stopping the service closes the Service Manager's channel and ends the whole stop sequence.
             f.TabControl.SelectedTab = f.tpInstall
             f.btnServiceStop.PerformClick()
             Pump(Function() f.lblStatoServizio.Text = Testi.SrvStateStopped AndAlso Not f.ClientChannelConnected)
+            Assert.EndsWith("ModbusSlaveUAService arrestato", File.ReadAllLines(srvLog).Last())
             Assert.True(f.btnConnetti.Enabled)
             AssertTab(f, Testi.ServiceInstalled, Testi.SrvStateStopped, False, True, True, False)
         Finally

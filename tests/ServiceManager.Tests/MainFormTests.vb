@@ -4,6 +4,7 @@ Imports Landador.McLog
 Imports Landador.Configurazione
 
 ''' <summary>The main window as modMain.Init builds it: address validation, the service's callbacks and the saved window place.</summary>
+<Collection("Service Manager window")>
 Public Class MainFormTests
 
     Public Sub New()
