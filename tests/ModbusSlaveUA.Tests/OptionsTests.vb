@@ -28,23 +28,7 @@ Public Class OptionsTests
 
     ''' <summary>Clicks Tools > Options; the modal dialog, once open, is handed to answer.</summary>
     Private Sub Options(answer As Action(Of frmOpzioni))
-        Dim t As New Timer With {.Interval = 50}
-        Dim failed As Exception = Nothing
-        AddHandler t.Tick, Sub()
-                               Dim dlg = Application.OpenForms.OfType(Of frmOpzioni)().FirstOrDefault()
-                               If dlg Is Nothing OrElse Not dlg.Visible Then Return
-                               t.Stop()
-                               Try
-                                   answer(dlg)
-                               Catch ex As Exception
-                                   failed = ex
-                                   dlg.Close()
-                               End Try
-                           End Sub
-        t.Start()
-        mMain.msStrumentiOpzioni.PerformClick()
-        t.Dispose()
-        If failed IsNot Nothing Then Throw failed
+        EditWindow.Dialog(Of frmOpzioni)(Sub() mMain.msStrumentiOpzioni.PerformClick(), answer)
     End Sub
 
     <Fact>

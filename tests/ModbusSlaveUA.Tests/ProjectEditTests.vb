@@ -180,34 +180,26 @@ Public Class ProjectEditTests
     Public Sub AreaDialogKeepsTheNumbersTypedWithTheKeyboardAndRefusesAnOverlap()
         EditWindow.Build(mMain)
         mMain.TV.SelectedNode = Slave(0)
-        Dim refused As String = Nothing
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim dlg = Application.OpenForms.OfType(Of frmMemoryArea)().FirstOrDefault()
-                               If dlg Is Nothing OrElse Not dlg.Visible Then Return
-                               t.Stop()
-                               Dim fields = dlg.Controls.OfType(Of NumericUpDown)().ToArray()
-                               Dim ok = CType(dlg.AcceptButton, Button)
-                               ' One key at a time into the field's text box, then the focus leaves it, as a click on OK does.
-                               Dim type = Sub(field As NumericUpDown, keys As String)
-                                              Dim box = field.Controls.OfType(Of TextBox)().Single()
-                                              For i = 1 To keys.Length
-                                                  box.Text = keys.Substring(0, i)
-                                              Next
-                                              GetType(UpDownBase).GetMethod("OnTextBoxLostFocus", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(field, {box, EventArgs.Empty})
-                                          End Sub
-                               type(fields(1), "64")
-                               type(fields(0), "15")
-                               refused = dlg.Controls.OfType(Of Label)().Single(Function(l) l.ForeColor = Drawing.Color.Firebrick).Text
-                               Assert.False(ok.Enabled)
-                               type(fields(0), "40")
-                               ok.PerformClick()
-                               If dlg.Visible Then dlg.Close()
-                           End Sub
-        t.Start()
-        mMain.msAddDispositivo.PerformClick()
-        t.Dispose()
-        Assert.Equal("Si sovrappone all'area 'HR'.", refused)
+        EditWindow.Dialog(Of frmMemoryArea)(Sub() mMain.msAddDispositivo.PerformClick(),
+               Sub(dlg)
+                   Dim fields = dlg.Controls.OfType(Of NumericUpDown)().ToArray()
+                   Dim ok = CType(dlg.AcceptButton, Button)
+                   ' One key at a time into the field's text box, then the focus leaves it, as a click on OK does.
+                   Dim type = Sub(field As NumericUpDown, keys As String)
+                                  Dim box = field.Controls.OfType(Of TextBox)().Single()
+                                  For i = 1 To keys.Length
+                                      box.Text = keys.Substring(0, i)
+                                  Next
+                                  GetType(UpDownBase).GetMethod("OnTextBoxLostFocus", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(field, {box, EventArgs.Empty})
+                              End Sub
+                   type(fields(1), "64")
+                   type(fields(0), "15")
+                   Assert.Equal("Si sovrappone all'area 'HR'.", dlg.Controls.OfType(Of Label)().Single(Function(l) l.ForeColor = Drawing.Color.Firebrick).Text)
+                   Assert.False(ok.Enabled)
+                   type(fields(0), "40")
+                   ok.PerformClick()
+                   If dlg.Visible Then dlg.Close()
+               End Sub)
         Dim ma = Slave(0).Slave.MemoryAreas.Single(Function(a) a.Name = "Area1")
         Assert.Equal({40, 64}, {ma.StartAddress, ma.Length})
     End Sub
@@ -261,6 +253,27 @@ Friend Module EditWindow
         GetType(LandadorAppBase).GetField("mFormMain", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(app, main)
         Return main
     End Function
+
+    ''' <summary>Runs open (which shows a dialog of type T modally) and hands the dialog, once shown, to answer.</summary>
+    Public Sub Dialog(Of T As Form)(open As Action, answer As Action(Of T))
+        Dim failure As Exception = Nothing
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim dlg = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                   If dlg Is Nothing OrElse Not dlg.Visible Then Return
+                                   timer.Stop()
+                                   Try
+                                       answer(dlg)
+                                   Catch ex As Exception
+                                       failure = ex
+                                       dlg.Close()
+                                   End Try
+                               End Sub
+        timer.Start()
+        open()
+        timer.Dispose()
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
 
     ''' <summary>Clicks an Edit menu item after the menu's state is worked out, as opening the menu does.</summary>
     Public Sub Click(main As frmMain, item As ToolStripMenuItem)

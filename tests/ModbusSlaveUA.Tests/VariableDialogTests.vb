@@ -25,30 +25,9 @@ Public Class VariableDialogTests
         File.Delete(mLogFile)
     End Sub
 
-    ''' <summary>Runs open (which shows the dialog modally) and hands the dialog, once shown, to answer.</summary>
-    Private Sub Dialog(open As Action, answer As Action(Of frmVariabili))
-        Dim failure As Exception = Nothing
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim dlg = Application.OpenForms.OfType(Of frmVariabili)().FirstOrDefault()
-                               If dlg Is Nothing OrElse Not dlg.Visible Then Return
-                               t.Stop()
-                               Try
-                                   answer(dlg)
-                               Catch ex As Exception
-                                   failure = ex
-                                   dlg.Close()
-                               End Try
-                           End Sub
-        t.Start()
-        open()
-        t.Dispose()
-        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
-    End Sub
-
     <Fact>
     Public Sub NewVariableNeedsAFreeValidNameAndTakesOnlyTheAreasTypesAndAddresses()
-        Dialog(Sub() mMain.msAddVariabile.PerformClick(),
+        EditWindow.Dialog(Of frmVariabili)(Sub() mMain.msAddVariabile.PerformClick(),
                Sub(dlg)
                    Dim tipi = dlg.cmbTipoDati.Items.Cast(Of Object).Select(Function(i) dlg.cmbTipoDati.GetItemText(i)).ToArray()
                    Assert.Contains("INT32", tipi)
@@ -90,7 +69,7 @@ Public Class VariableDialogTests
     Public Sub PropertiesPageThroughTheAreaApplyingValidChangesAndCancelKeepsTheRest()
         mMain.ActiveControl = mMain.grdVariabili
         mMain.grdVariabili.Row = 1
-        Dialog(Sub() EditWindow.Click(mMain, mMain.msEditProprietà),
+        EditWindow.Dialog(Of frmVariabili)(Sub() EditWindow.Click(mMain, mMain.msEditProprietà),
                Sub(dlg)
                    Dim nav = dlg.NavigationBar
                    Assert.Equal("Intero", dlg.txtNome.Text)
