@@ -92,11 +92,14 @@ Public Class InstallTabTests
             AssertTab(f, Testi.ServiceInstalled, Testi.SrvStateRunning, False, False, False, True)
 
             ' Connect once the service has opened its channel; the settings and the status arrive.
-            f.TabControl.SelectedTab = f.tpConnect
-            Pump(Function()
-                     If f.btnConnetti.Enabled Then f.btnConnetti.PerformClick()
-                     Return f.ClientChannelConnected
-                 End Function)
+            Dim connect = Sub()
+                              f.TabControl.SelectedTab = f.tpConnect
+                              Pump(Function()
+                                       If f.btnConnetti.Enabled Then f.btnConnetti.PerformClick()
+                                       Return f.ClientChannelConnected
+                                   End Function)
+                          End Sub
+            connect()
             Pump(Function() f.lblProjectFile.Text = project AndAlso f.lblStatoApplicazione.Text = Testi.ApplicationStopped)
             Assert.False(f.chkStartAppOnStart.Checked)
             Assert.True(f.chkStartChannelOnStart.Checked)
@@ -107,16 +110,15 @@ Public Class InstallTabTests
             f.btnStopApplication.PerformClick()
             Pump(Function() f.lblStatoApplicazione.Text = Testi.ApplicationStopped)
 
-            ' File > Exit while connected; the program's end drops its connection. Then a new Service Manager connects.
+            ' File > Exit while connected ends the session; the program's end then drops its connection. Then a new
+            ' Service Manager connects.
             Dim oldChannel = CType(f.ClientChannel, ServiceModel.ICommunicationObject)
+            Dim lines = File.ReadAllLines(srvLog).Length
             f.msFileEsci.PerformClick()
+            Pump(Function() File.ReadAllLines(srvLog).Skip(lines).Any(Function(l) l.Contains("Client disconnesso")))
             oldChannel.Abort()
             f = Open()
-            f.TabControl.SelectedTab = f.tpConnect
-            Pump(Function()
-                     If f.btnConnetti.Enabled Then f.btnConnetti.PerformClick()
-                     Return f.ClientChannelConnected
-                 End Function)
+            connect()
 
             ' Stopping the service closes the Service Manager's channel and ends the whole stop sequence.
             f.TabControl.SelectedTab = f.tpInstall
