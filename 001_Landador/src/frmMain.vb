@@ -352,9 +352,9 @@ Class frmMain
     Private Sub btnInstalla_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInstalla.Click
 
         If Me.isServiceFilePathOK Then
+            Dim saveOut = Console.Out
             Try
                 Me.Cursor = Cursors.WaitCursor
-                Dim saveOut = Console.Out
 
                 Dim ms As New IO.MemoryStream
                 Dim sw As New IO.StreamWriter(ms)
@@ -376,6 +376,7 @@ Class frmMain
                 ServiceLogger.WriteInfo(s.Trim, True)
 
             Catch ex As Exception
+                Console.SetOut(saveOut)
                 ServiceLogger.WriteError(ex.ToString, True)
             End Try
             Me.Cursor = Cursors.Default
@@ -387,9 +388,9 @@ Class frmMain
     Private Sub btnDisinstalla_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDisinstalla.Click
 
         If Me.isServiceFilePathOK Then
+            Dim saveOut = Console.Out
             Try
                 Me.Cursor = Cursors.WaitCursor
-                Dim saveOut = Console.Out
 
                 Dim ms As New IO.MemoryStream
                 Dim sw As New IO.StreamWriter(ms)
@@ -411,6 +412,7 @@ Class frmMain
                 ServiceLogger.WriteInfo(s.Trim, True)
 
             Catch ex As Exception
+                Console.SetOut(saveOut)
                 ServiceLogger.WriteError(ex.ToString, True)
             End Try
             Me.Cursor = Cursors.Default
@@ -809,7 +811,7 @@ Class frmMain
         End With
 
         With Me.msAiutoAbout
-            .Text &= Configurazione.App.Nome
+            If Not .Text.EndsWith(Configurazione.App.Nome) Then .Text &= Configurazione.App.Nome
             Me.MyImageList1.SetImageKeyTSI(Me.msAiutoAbout, "AppIcon")
 
             'Form text

@@ -106,7 +106,7 @@ Friend Class LandadorService
 
     With mLandadorApplication
       'INIT SERVER OPC
-      .ServerOPC.LoadConfiguration(.Logger, .SettingUA)
+      Await .ServerOPC.LoadConfiguration(.Logger, .SettingUA)
 
       If (.ServerOPC.IsConfigurationOK = False) Then
         .ServiceLogger.WriteError("OPC Server Configuration failed!!", True)

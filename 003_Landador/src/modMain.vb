@@ -41,7 +41,7 @@ Module modMain
                 With LandadorApplication
                     .Init(True, True)
                     Try
-                        .ServerOPC.LoadConfiguration(.Logger, .SettingUA)
+                        .ServerOPC.LoadConfiguration(.Logger, .SettingUA).Wait()
                         If .ServerOPC.IsConfigurationOK Then
                             ' Only the first real argument is checked, without regard to case;
                             ' element 0 is the executable path.

@@ -133,6 +133,10 @@ Public Class NodeManagerTests
         mNm.OnUnknownNodeId = Function(id) Add(CStr(id.Identifier)) IsNot Nothing
         Assert.Equal(StatusCodes.Good, Write("Area.Dyn", 4.0))
         Assert.Equal(4.0, CType(mNm.Find("Area.Dyn"), BaseDataVariableState).Value)
+        ' A host that creates no node leaves the request refused.
+        mNm.OnUnknownNodeId = Function(id) False
+        Dim handle = GetType(LandadorNodeManager).GetMethod("GetManagerHandle", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.Null(handle.Invoke(mNm, {mNm.SystemContext, New NodeId("Area.Ghost", mNm.NamespaceIndex), Nothing}))
     End Sub
 
 End Class

@@ -230,6 +230,9 @@ Public Class ProjectEditTests
         sort(4)
         sort(8)
         Assert.Equal({"Testo", "Alfa", "Reale", "Intero"}, Names(vars))
+        ' with a slave selected there is no list to sort
+        mMain.TV.SelectedNode = Slave(0)
+        sort(0)
     End Sub
 
 End Class

@@ -116,6 +116,13 @@ Public Class ServerConfigTests
                        Assert.False(AddServerUser(dlg, "operatore", "Altra1"))
                        Assert.True(AddServerUser(dlg, "ospite", "Ospite1"))
                        Assert.Equal({"operatore", "ospite"}, GridUsers(dlg))
+                       ' Nor may a user be renamed to it.
+                       Using fu As New frmUsers(mApp, CType(dlg.grdUser.Rows(dlg.grdUser.Rows.Fixed + 1).DataSource, User))
+                           fu.Show(dlg)
+                           fu.txtNome.Text = "operatore"
+                           Assert.False(fu.NavigationBar.btnOK.Enabled)
+                           fu.Close()
+                       End Using
                    End Sub)
         ' Closed without OK: nothing reached the settings.
         With mApp.SettingUA.ServerConfig

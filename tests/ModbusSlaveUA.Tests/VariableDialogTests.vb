@@ -92,4 +92,18 @@ Public Class VariableDialogTests
         Assert.Equal("Reale2", CType(mMain.grdVariabili.Rows(2).DataSource, Variable).Name)
     End Sub
 
+    <Fact>
+    Public Sub PagingFromATwoRegisterVariableToOneAtTheAreaEndShowsItsAddress()
+        mHR.Variables.Insert(2, New Variable With {.Name = "Ultimo", .DataType = ModbusSlaveDataType.INT16, .AddressBase1 = 20})
+        mMain.ActiveControl = mMain.grdVariabili
+        mMain.grdVariabili.Row = 2
+        EditWindow.Dialog(Of frmVariabili)(Sub() EditWindow.Click(mMain, mMain.msEditProprietà),
+               Sub(dlg)
+                   Assert.Equal({"Reale", "19"}, {dlg.txtNome.Text, dlg.txtIndirizzo.Maximum.ToString})
+                   dlg.NavigationBar.btnNext.PerformClick()
+                   Assert.Equal({"Ultimo", "20"}, {dlg.txtNome.Text, dlg.txtIndirizzo.Value.ToString})
+                   dlg.NavigationBar.btnCancel.PerformClick()
+               End Sub)
+    End Sub
+
 End Class

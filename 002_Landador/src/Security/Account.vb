@@ -128,6 +128,7 @@ Namespace Security
                 ' Disposed as soon as the constructor has copied its values.
                 group.Dispose()
             Next
+            collectionGroupsWMI.Dispose()
             ' The read-only wrapper stops callers from changing the returned list.
             Return New ReadOnlyCollection(Of Account)(list)
         End Function

@@ -66,7 +66,9 @@ Namespace Communication
       Me.mCallback = OperationContext.Current.GetCallbackChannel(Of IServiceChannelCallback)
       Me.mContextChannel = OperationContext.Current.Channel
 
-      ServiceChannel.msServiceChannels.Add(Me)
+      SyncLock ServiceChannel.msServiceChannels
+        ServiceChannel.msServiceChannels.Add(Me)
+      End SyncLock
 
       Me.LandadorApplication.ServiceLogger.WriteInfo(Landador.Risorse.TestiCommon.ConnectEnd.FormatWith(Me.mContextChannel.SessionId), True)
     End Sub
@@ -142,7 +144,9 @@ Namespace Communication
       Me.LandadorApplication.ServiceLogger.WriteInfo(Landador.Risorse.TestiCommon.Disconnect.FormatWith(Me.mContextChannel.SessionId), True)
 
       Me.mContextChannel = Nothing
-      ServiceChannel.msServiceChannels.Remove(Me)
+      SyncLock ServiceChannel.msServiceChannels
+        ServiceChannel.msServiceChannels.Remove(Me)
+      End SyncLock
       Me.mCallback = Nothing
     End Sub
 

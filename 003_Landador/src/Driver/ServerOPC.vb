@@ -30,7 +30,11 @@ Public Class ServerOPC : Implements IDisposable
             If disposing Then
                 If mTimer IsNot Nothing Then
                     mTimer.Stop()
+                    mTimer.Dispose()
+                    ' The timer exists only once Initialize has started the server.
+                    mServer.Stop()
                 End If
+                If mConfiguration IsNot Nothing Then RemoveHandler mConfiguration.CertificateValidator.CertificateValidation, AddressOf certificateValidator_CertificateValidation
             End If
             Me.disposedValue = True
         End If
@@ -281,7 +285,7 @@ Public Class ServerOPC : Implements IDisposable
         Return False
     End Function
 
-    Public Async Sub LoadConfiguration(logger As McLog.Log, setting As SettingsUA)
+    Public Async Function LoadConfiguration(logger As McLog.Log, setting As SettingsUA) As Task
         Me.Logger = logger
         mConfiguration = Nothing
         mSetting = setting
@@ -344,7 +348,7 @@ Public Class ServerOPC : Implements IDisposable
         End Try
 
         mConfiguration = applicazioneConfig
-    End Sub
+    End Function
 
     Public Async Function Initialize() As Task(Of Boolean)
         Return Await Initialize(Nothing, Nothing)

@@ -532,6 +532,7 @@ Partial Friend Class frmConfigServer
         ' The second argument is True only for the OPC UA server user button.
         Dim frm As New frmUsers(mLandadorApplication, CType(sender, Button) Is btnAddOPCUAServer)
         frm.ShowDialog(Me)
+        frm.Dispose()
     End Sub
 
     Public Sub AggiornaGrids()
@@ -562,6 +563,7 @@ Partial Friend Class frmConfigServer
         Dim user = DirectCast(grdUser.Rows(row).DataSource, OPCUA.Server.User)
         Dim frm As New frmUsers(mLandadorApplication, user)
         frm.ShowDialog(Me)
+        frm.Dispose()
     End Sub
 
     Private Sub btnDeleteUsers_Click(sender As Object, e As EventArgs) Handles btnDeleteUsers.Click

@@ -140,15 +140,18 @@ Partial Friend Class frmMain
     Private Sub msAddConnessione_Click(ByVal sender As Object, ByVal e As EventArgs) Handles msAddConnessione.Click
         Dim frm As New frmConnessioni(modbusSlaveApplication)
         frm.ShowDialog(Me)
+        frm.Dispose()
     End Sub
 
     Private Sub msAddDispositivo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles msAddDispositivo.Click
         If IsNodoConnessione(TV.SelectedNode) Then
             Dim frm As New frmMemoryArea(modbusSlaveApplication, CType(TV.SelectedNode, NodoSlave))
             frm.ShowDialog(Me)
+            frm.Dispose()
         ElseIf IsNodoMemoryArea(TV.SelectedNode) Then
             Dim frm As New frmMemoryArea(modbusSlaveApplication, CType(TV.SelectedNode.Parent, NodoSlave))
             frm.ShowDialog(Me)
+            frm.Dispose()
         Else
             showError(TestiCommon.mnuAddDispositivo_Click)
         End If
@@ -184,6 +187,7 @@ Partial Friend Class frmMain
         End If
 
         frm.ShowDialog(Me)
+        frm.Dispose()
 
         ' The variable grid is refreshed after the dialog, which may have added variables.
         bsVariable.ResetBindings(False)

@@ -153,11 +153,13 @@ Partial Friend Class frmMain
             If IsNodoConnessione(node) Then
                 Dim frmConn As New Landador.ModbusUI.frmConnessioni(modbusSlaveApplication, node)
                 frmConn.ShowDialog(Me)
+                frmConn.Dispose()
             Else
                 ' Any node that is not a slave is treated as a memory area whose parent is a
                 ' NodoSlave, matching the two-level tree built by updateTV.
                 Dim frmMA As New Landador.ModbusUI.frmMemoryArea(modbusSlaveApplication, DirectCast(node.Parent, NodoSlave), DirectCast(node, NodoMemoryArea))
                 frmMA.ShowDialog(Me)
+                frmMA.Dispose()
             End If
         End If
     End Sub
@@ -307,8 +309,8 @@ Partial Friend Class frmMain
         End With
 
         ' The underlying list is sorted with the shared comparer instead of relying on the grid's
-        ' sort, so the order survives ResetBindings.
-        mVariables.Sort(VariableComparer.Default)
+        ' sort, so the order survives ResetBindings. With no memory area selected there is no list.
+        If mVariables IsNot Nothing Then mVariables.Sort(VariableComparer.Default)
         grdVariabili.Refresh()
 
     End Sub
@@ -387,6 +389,7 @@ Partial Friend Class frmMain
         Dim var As Modbus.Variable = DirectCast(grdVariabili.Rows(row).DataSource, Modbus.Variable)
         Dim f As New Landador.Finestre.frmVariabili(mLandadorApplication, TV.SelectedNode, var)
         f.ShowDialog(Me)
+        f.Dispose()
 
         ' Forced, because the same node is still selected and AggiornaGrids would otherwise keep
         ' the old list.
@@ -419,6 +422,9 @@ Partial Friend Class frmMain
         ' The False branch also attaches the click handlers, so it must run only once or every
         ' click would fire twice.
         If update Then
+            cmTaglia.Text = msEditTaglia.Text
+            cmCopia.Text = msEditCopia.Text
+            cmIncolla.Text = msEditIncolla.Text
             cmElimina.Text = msEditElimina.Text
 
 

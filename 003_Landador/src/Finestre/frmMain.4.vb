@@ -52,7 +52,7 @@ Partial Friend Class frmMain
             End If
             ' The steps from here on run on every call, even when the language is unchanged.
             addView()
-            msAiutoAbout.Text += App.Descrizione + " ..."
+            If Not msAiutoAbout.Text.EndsWith(App.Descrizione + " ...") Then msAiutoAbout.Text += App.Descrizione + " ..."
             MyImageList1.SetImageKeyTSI(msAiutoAbout, "AppIcon")
             SetText()
             NI.Text = App.Descrizione
@@ -178,7 +178,7 @@ Partial Friend Class frmMain
             TopMost = .TopMost
         End With
         With Me.mLandadorApplication
-            .ServerOPC.LoadConfiguration(Me.mLandadorApplication.Logger, Me.mLandadorApplication.SettingUA)
+            Await .ServerOPC.LoadConfiguration(Me.mLandadorApplication.Logger, Me.mLandadorApplication.SettingUA)
             ' A bad server configuration ends loading here: no tags, no window placement and no
             ' project.
             If Not (.ServerOPC.IsConfigurationOK) Then Exit Sub

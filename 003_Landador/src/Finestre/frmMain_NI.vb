@@ -271,6 +271,7 @@ Partial Friend Class frmMain
     Private Sub msStrumentiOpzioni_Click(sender As System.Object, e As System.EventArgs) Handles msStrumentiOpzioni.Click
         Dim fo As New frmOpzioni(mLandadorApplication)
         fo.ShowDialog(Me)
+        fo.Dispose()
 
         ' Runs whatever the dialog result was, so any date and time format change applies at once.
         Me.updateDateTimeFormat()
@@ -286,6 +287,7 @@ Partial Friend Class frmMain
     Private Sub msStrumentiConfigServer_Click(sender As System.Object, e As System.EventArgs) Handles msStrumentiConfigServer.Click
         Dim fco As New frmConfigServer(mLandadorApplication)
         fco.ShowDialog(Me)
+        fco.Dispose()
     End Sub
 
     Private Sub msStrumentiAvvio_Click(sender As System.Object, e As System.EventArgs) Handles msStrumentiAvvio.Click

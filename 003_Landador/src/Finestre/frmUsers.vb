@@ -282,7 +282,7 @@ Friend Class frmUsers
                 isOK = isOK AndAlso existing Is Nothing
             Else
                 If Me.txtNome.Text <> mUser.Name Then
-                    isOK = isOK AndAlso (existing Is Nothing OrElse existing IsNot mUser)
+                    isOK = isOK AndAlso (existing Is Nothing OrElse existing Is mUser)
                 End If
             End If
             mIsOK = isOK

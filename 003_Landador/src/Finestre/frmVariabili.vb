@@ -401,8 +401,9 @@ Friend Class frmVariabili
     Private Sub toFrm()
         With mVariabile
             txtNome.Text = .Name
-            txtIndirizzo.Value = CDec(.AddressBase1)
+            ' The type sets the address range, so it comes before the address.
             cmbTipoDati.SelectedValue = .DataType
+            txtIndirizzo.Value = CDec(.AddressBase1)
             chkWritable.Checked = .IsWritable
             cmbBit.SelectedIndex = .Bit
             setUpDownValue(txtLunghezza, .Length)

@@ -42,7 +42,7 @@ Namespace OPCUA.Server
             End If
         End Sub
         Protected Overrides Sub Dispose(disposing As Boolean)
-
+            MyBase.Dispose(disposing)
         End Sub
 
         Public ReadOnly Property Root As FolderState
@@ -898,12 +898,13 @@ Namespace OPCUA.Server
                 Dim predefinedNode As NodeState = Nothing
 
                 ' A node not yet registered gets one chance to be created by the host through
-                ' OnUnknownNodeId. Without a callback the request is refused.
+                ' OnUnknownNodeId. Without a callback, or when the callback creates no node, the
+                ' request is refused.
                 If Not PredefinedNodes.TryGetValue(nodeId, predefinedNode) Then
                     If mOnUnknownNodeId IsNot Nothing Then
                         ' After OnUnknownNodeId there will be a chance that the node is known
                         ' when second call to TryGetValue, return validated NodeHandle
-                        If mOnUnknownNodeId.Invoke(nodeId) AndAlso Not PredefinedNodes.TryGetValue(nodeId, predefinedNode) Then
+                        If Not mOnUnknownNodeId.Invoke(nodeId) OrElse Not PredefinedNodes.TryGetValue(nodeId, predefinedNode) Then
                             Return Nothing
                         End If
                     Else
