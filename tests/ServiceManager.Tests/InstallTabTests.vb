@@ -110,12 +110,14 @@ Public Class InstallTabTests
             f.btnStopApplication.PerformClick()
             Pump(Function() f.lblStatoApplicazione.Text = Testi.ApplicationStopped)
 
-            ' File > Exit while connected ends the session; the program's end then drops its connection. Then a new
-            ' Service Manager connects.
+            ' File > Exit while connected ends the session; the program's end then drops its connection, once the
+            ' service has had the time a process takes to end to finish the disconnect (dropped sooner, Mono's
+            ' service sometimes leaves the next connection unanswered). Then a new Service Manager connects.
             Dim oldChannel = CType(f.ClientChannel, ServiceModel.ICommunicationObject)
             Dim lines = File.ReadAllLines(srvLog).Length
             f.msFileEsci.PerformClick()
             Pump(Function() File.ReadAllLines(srvLog).Skip(lines).Any(Function(l) l.Contains("Client disconnesso")))
+            Threading.Thread.Sleep(500)
             oldChannel.Abort()
             f = Open()
             connect()
