@@ -23,6 +23,8 @@ Public Class CommandLineTests
     Private Shared ReadOnly CommonIni As String = Path.Combine(Common, Product, "ModbusSlaveUA_Common.ini")
     Private Shared ReadOnly UrlAcl As String = Path.Combine(Common, "Landador", "urlacl.txt")
 
+    ' The Service Manager's tests change these files too, from another process.
+    Private ReadOnly mLock As Net.Sockets.TcpListener = ServiceFixture.LockServiceFiles()
     Private ReadOnly mSaved As New Dictionary(Of String, Byte())
 
     Public Sub New()
@@ -46,6 +48,7 @@ Public Class CommandLineTests
                 File.WriteAllBytes(kv.Key, kv.Value)
             End If
         Next
+        mLock.Stop()
     End Sub
 
     Private Shared Function Run(switch As String) As String
