@@ -21,16 +21,9 @@ Module AssemblyVersion
     ''' </summary>
     Public Const ApplicationName As String = "Modbus Slave UA Service Manager"
     Public Const SERVICE_NAME As String = "ModbusSlaveUAService"
-    ''' <summary>
-    ''' Settings.ServiceFilePath builds its default from its own "ModbusSlaveUA.exe" literal, so a
-    ''' new name here must be repeated there.
-    ''' </summary>
     Public Const SERVICE_FILE As String = "ModbusSlaveUA"
 
     Public Const OpcServerName As String = "OPC Server UA Modbus Slave"
-    ''' <summary>
-    ''' Settings.Server defaults to the same literal, so change both together.
-    ''' </summary>
     Public Const ServerAddress As String = "localhost:8358"
 
 

@@ -5,16 +5,13 @@ Imports System.IO
 Public Class Settings : Inherits UserSettingsBase
     Public Property SettingsServiceLog As ImpostazioniLog
     Public Property SettingsFinestra As ImpostazioniFinestra
-    ''' <summary>
-    ''' This duplicates AssemblyVersion.ServerAddress, so keep the two equal.
-    ''' </summary>
-    Public Property Server As String = "localhost:8358"
+    Public Property Server As String = ServerAddress
     Private mServiceFilePath As String = String.Empty
     Public Property ServiceFilePath As String
         Get
             ' A null or empty value is replaced by the default on read, so assigning "" restores
             ' the default path.
-            If String.IsNullOrEmpty(mServiceFilePath) Then mServiceFilePath = App.Directory & "ModbusSlaveUA.exe"
+            If String.IsNullOrEmpty(mServiceFilePath) Then mServiceFilePath = App.Directory & SERVICE_FILE & ".exe"
             Return mServiceFilePath
         End Get
         Set(value As String)

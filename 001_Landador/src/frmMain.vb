@@ -34,17 +34,17 @@ Class frmMain
 
 #Region " Impostazioni finestra "
 
-    Private mLeft2, mTop2 As Integer
-    Private mWidth2, mHeight2 As Integer 'Dimensioni della form in forma normale
+    Private mLeft, mTop As Integer
+    Private mWidth, mHeight As Integer 'Dimensioni della form in forma normale
 
     Public Property Impostazioni() As ImpostazioniFinestra
         Get
             Dim imp As New ImpostazioniFinestra
             With imp
-                .Left = mLeft2
-                .Top = mTop2
-                .Width = mWidth2
-                .Height = mHeight2
+                .Left = mLeft
+                .Top = mTop
+                .Width = mWidth
+                .Height = mHeight
                 .WindowState = Me.WindowState
                 .LoggerColumnsWidths.Clear()
                 .LoggerColumnsWidths.AddRange(ServiceLogger.LogControl.ColumnsWidth)
@@ -63,10 +63,10 @@ Class frmMain
 
     Private Sub dimensioni_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize, Me.Move
         If Me.WindowState = FormWindowState.Normal Then
-            mLeft2 = Me.Left
-            mTop2 = Me.Top
-            mWidth2 = Me.Width
-            mHeight2 = Me.Height
+            mLeft = Me.Left
+            mTop = Me.Top
+            mWidth = Me.Width
+            mHeight = Me.Height
         End If
     End Sub
 
@@ -128,10 +128,6 @@ Class frmMain
 
         Me.btnRegistryAdd.Visible = False
         Me.btnRegistryRemove.Visible = False
-        Me.chkExitWithNoClient.Visible = False
-        Me.lblExitWithNoClient.Visible = False
-        Me.chkExitWithNoClient.Visible = False
-        Me.lblExitWithNoClient.Visible = False
         Me.chkExitWithNoClient.Visible = False
         Me.lblExitWithNoClient.Visible = False
 
@@ -256,7 +252,7 @@ Class frmMain
         Dim srvs As System.ServiceProcess.ServiceController() = System.ServiceProcess.ServiceController.GetServices
 
         For Each sc As System.ServiceProcess.ServiceController In srvs
-            If sc.ServiceName = "ModbusSlaveUAService" Then
+            If sc.ServiceName = SERVICE_NAME Then
                 Me.mServiceController = sc
                 Exit For
             End If
@@ -700,7 +696,7 @@ Class frmMain
         'Selezionare il file da aprire:
         Dim cd As New OpenFileDialog
         With cd
-            .Filter = "File {0} (*.{0})|*.{0}".FormatWith(".mosX".RemoveLeft(1))
+            .Filter = "File {0} (*.{0})|*.{0}".FormatWith(ProjectExtension.RemoveLeft(1))
             .FilterIndex = 1
             .RestoreDirectory = True
             .CheckFileExists = True
@@ -762,7 +758,7 @@ Class frmMain
         'Selezionare il file da aprire:
         Dim cd As New OpenFileDialog
         With cd
-            .Filter = "Service ({0}.exe)|{0}.exe".FormatWith("ModbusSlaveUA")
+            .Filter = "Service ({0}.exe)|{0}.exe".FormatWith(SERVICE_FILE)
             .FilterIndex = 1
             .RestoreDirectory = True
             .CheckFileExists = True

@@ -52,8 +52,8 @@ Module modMain
 
     Public Sub Main()
         Try
-            Dim asa As New My.MyApp
-            asa.Run(Environment.GetCommandLineArgs())
+            Dim myApp As New My.MyApp
+            myApp.Run(Environment.GetCommandLineArgs())
         Catch ex As Exception
             ' ServiceLogger is still Nothing if the failure happens before Init creates it.
             ServiceLogger?.WriteException(ex.ToString, True)
