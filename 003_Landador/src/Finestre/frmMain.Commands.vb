@@ -25,12 +25,12 @@ Partial Friend Class frmMain
             Dim imp As New ImpostazioniFinestra
             With imp
                 .WindowState = Me.WindowState
-                ' The bounds come from the stored mLeft2 to mHeight2 fields, not from the form's
+                ' The bounds come from the stored mLeft to mHeight fields, not from the form's
                 ' live bounds.
-                .Left = mLeft2
-                .Top = mTop2
-                .Width = mWidth2
-                .Height = mHeight2
+                .Left = mLeft
+                .Top = mTop
+                .Width = mWidth
+                .Height = mHeight
 
                 .PosSplitter = Splitter.SplitPosition
 
@@ -198,13 +198,13 @@ Partial Friend Class frmMain
     End Sub
 
     Private Function getExtensionFilter() As String
-        Dim allExepetions As String() = ".mosX".Split(";"c)
+        Dim allExtensions As String() = ".mosX".Split(";"c)
         Dim i As Integer
         Dim s As String = String.Empty
-        For i = 0 To allExepetions.Length - 1
+        For i = 0 To allExtensions.Length - 1
             ' Each extension adds an entry such as "File mosX (*.mosX)|*.mosX|". The trailing "|"
             ' is then cut off.
-            s &= "File " & allExepetions(i).Substring(1) & " (*" & allExepetions(i) & ")|*" & allExepetions(i) & "|"
+            s &= "File " & allExtensions(i).Substring(1) & " (*" & allExtensions(i) & ")|*" & allExtensions(i) & "|"
         Next
         ' rimuove "|" finale 
         s = s.Substring(0, s.Length - 1)

@@ -164,13 +164,13 @@ Partial Friend Class frmMain
             ' Windows reports -32000 as the position of a minimized window. That value must not
             ' overwrite the last normal position.
             If Me.Left <> -32000 Then
-                mLeft2 = Me.Left
+                mLeft = Me.Left
             End If
             If Me.Top <> -32000 Then
-                mTop2 = Me.Top
+                mTop = Me.Top
             End If
-            mWidth2 = Me.Width
-            mHeight2 = Me.Height
+            mWidth = Me.Width
+            mHeight = Me.Height
         End If
         If Me.WindowState = FormWindowState.Minimized Then
             'Quando la finestra viene minimizzata spariscie
@@ -321,7 +321,7 @@ Partial Friend Class frmMain
         Me.TopMost = msStrumentiTopMost.Checked
     End Sub
 
-    Private Sub msStrumentiXX_Click(sender As System.Object, e As System.EventArgs) Handles msStrumentiItaliano.Click, msStrumentiInglese.Click
+    Private Sub msStrumentiLingua_Click(sender As System.Object, e As System.EventArgs) Handles msStrumentiItaliano.Click, msStrumentiInglese.Click
         Dim imp As ImpostazioniFinestra
         ' The window layout is taken before the language change and applied again afterwards, so
         ' the window keeps the layout it had before the switch.
