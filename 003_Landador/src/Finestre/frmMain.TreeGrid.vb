@@ -226,7 +226,7 @@ Partial Friend Class frmMain
             If (ctlMA.NodoMemoryArea IsNot MA_SelectedInTV) OrElse forceUpdate = True Then
                 ctlMA.NodoMemoryArea = MA_SelectedInTV
 
-                mVariables = DirectCast(node, NodoMemoryArea).MemoryArea.Variables
+                mVariables = MA_SelectedInTV.MemoryArea.Variables
 
             End If
         Else ' nodo non è una MemoryArea
@@ -238,8 +238,8 @@ Partial Friend Class frmMain
 
         ' The third grid column is shown only while the driver runs, because values are editable
         ' only then (see SetUnboundValue).
-        grdVariabili.Cols(2).Visible = mLandadorApplication.DriverAvviato
-        grdVariabili.Cols(2).Style.BackColor = colVisibleBackColor
+        grdVariabili.Cols(grdVariabiliCols.NuovoValore).Visible = mLandadorApplication.DriverAvviato
+        grdVariabili.Cols(grdVariabiliCols.NuovoValore).Style.BackColor = colVisibleBackColor
 
         bsVariable.DataSource = mVariables
         ' False refreshes the values without rebuilding the column schema.
