@@ -112,7 +112,7 @@ Partial Friend Class frmConfigServer
             ' it.
             Landador.Driver.ServerConfigFunctions.UpdateReservation(mLandadorApplication.Logger, .ServerConfig)
             lblReservedUrl.Text = Landador.Driver.ServerConfigFunctions.GetReservation
-            checkReserverdUrl()
+            checkReservedUrl()
 
             'Apre le porte firewall che servono con e senza privilegi elevati
             mPorteFirewall = Landador.Driver.ServerConfigFunctions.SetFirewallAccessPorts(.ServerConfig)
@@ -174,8 +174,7 @@ Partial Friend Class frmConfigServer
         End With
 
         ' This makes the header row 20% taller. For example, 18 becomes CInt(21.6) = 22.
-        Dim hh As Integer = CInt(grdUser.Rows(0).HeightDisplay * 1.2)
-        grdUser.Rows(0).HeightDisplay = hh
+        grdUser.Rows(0).HeightDisplay = CInt(grdUser.Rows(0).HeightDisplay * 1.2)
 
         lblAdminRequested.Visible = Not Landador.Utils.UserUtils.IsAdministrator()
 
@@ -317,7 +316,7 @@ Partial Friend Class frmConfigServer
                 chkAutoAcceptUntrustedCertificates.Checked = .AutoAcceptUntrustedCertificates
 
                 lblReservedUrl.Text = Landador.Driver.ServerConfigFunctions.GetReservation
-                checkReserverdUrl()
+                checkReservedUrl()
                 ' The list is copied into the form's working list, and the grid binds to that
                 ' copy.
                 mUsers.AddRange(.Users)
@@ -348,15 +347,15 @@ Partial Friend Class frmConfigServer
     ''' the ports now in the spinners, not the saved ones.
     ''' </summary>
     Private Sub firewallPortsToFrm()
-        Dim ppp As String = String.Empty
+        Dim ports As String = String.Empty
         For Each p As Integer In mPorteFirewall
-            If Not String.IsNullOrEmpty(ppp) Then ppp &= ", "
-            ppp &= p.ToString
+            If Not String.IsNullOrEmpty(ports) Then ports &= ", "
+            ports &= p.ToString
         Next
-        If [String].IsNullOrEmpty(ppp) Then
+        If [String].IsNullOrEmpty(ports) Then
             lblFirewallAccessPorts.Text = Landador.Risorse.TestiCommon.FirewallNoPorts
         Else
-            lblFirewallAccessPorts.Text = ppp
+            lblFirewallAccessPorts.Text = ports
         End If
 
         If getIsFirewallOK(Decimal.ToInt32(txtHttpsPort.Value)) Then
@@ -456,7 +455,7 @@ Partial Friend Class frmConfigServer
             If txtHttpsPort.Value = txtTcpPort.Value Then txtTcpPort.Value -= 1
         End If
         firewallPortsToFrm()
-        checkReserverdUrl()
+        checkReservedUrl()
     End Sub
 
     ''' <summary>
@@ -476,7 +475,7 @@ Partial Friend Class frmConfigServer
 
 #Region "Reserved Url"
 
-    Private Sub checkReserverdUrl()
+    Private Sub checkReservedUrl()
         Dim iserror As Boolean
         If chkHttpsEnable.Checked Then
             If lblReservedUrl.Text.IsEmptyOrWhiteSpace Then
@@ -521,7 +520,7 @@ Partial Friend Class frmConfigServer
     ''' <summary>
     ''' At least one security mode must stay on, and None is the fallback.
     ''' </summary>
-    Private Sub chkchkSecurityMode_CheckedChanged(sender As Object, e As EventArgs) Handles chkSecurityModeNone.CheckedChanged, chkSecurityModeSign.CheckedChanged, chkSecurityModeSignEncrypt.CheckedChanged
+    Private Sub chkSecurityMode_CheckedChanged(sender As Object, e As EventArgs) Handles chkSecurityModeNone.CheckedChanged, chkSecurityModeSign.CheckedChanged, chkSecurityModeSignEncrypt.CheckedChanged
         If Not chkSecurityModeNone.Checked AndAlso Not chkSecurityModeSign.Checked AndAlso Not chkSecurityModeSignEncrypt.Checked Then
             chkSecurityModeNone.Checked = True
         End If
@@ -548,12 +547,12 @@ Partial Friend Class frmConfigServer
     End Sub
 
     Private Sub grd_BeforeDoubleClick(sender As Object, e As C1.Win.C1FlexGrid.BeforeMouseDownEventArgs) Handles grdUser.BeforeDoubleClick
-        Dim m = DirectCast(sender, C1.Win.C1FlexGrid.C1FlexGrid).HitTest(e.X, e.Y)
-        If m.Type = C1.Win.C1FlexGrid.HitTestTypeEnum.Cell Then
+        Dim hti = DirectCast(sender, C1.Win.C1FlexGrid.C1FlexGrid).HitTest(e.X, e.Y)
+        If hti.Type = C1.Win.C1FlexGrid.HitTestTypeEnum.Cell Then
             ' Only hits on a cell open the user editor. The grid's own double-click handling is
             ' cancelled.
             e.Cancel = True
-            userPropertyFromRow(m.Row)
+            userPropertyFromRow(hti.Row)
         End If
     End Sub
 

@@ -115,11 +115,11 @@ Friend Class frmOpzioni
     '--------------------------------------- 
     Private Sub modificato(ByVal val As Boolean)
         mModificato = val
-        Dim tmp As Boolean = True
-        mIsOK = tmp
-        NavigationBar.btnOK.Enabled = tmp
+        Dim isOK As Boolean = True
+        mIsOK = isOK
+        NavigationBar.btnOK.Enabled = isOK
         ' Apply is enabled only while there are unapplied changes.
-        NavigationBar.btnApply.Enabled = If(Not tmp, False, val)
+        NavigationBar.btnApply.Enabled = If(Not isOK, False, val)
     End Sub
 
 End Class

@@ -225,13 +225,9 @@ Friend Class frmVariabili
         ' + 1 - 2 = 99.
         Dim MaxRegister As Integer = mMemoryArea.Length + 1 - numElem
 
-        Dim Max As Integer
-
-        Max = MaxRegister
-
         ' Addresses are base 1.
         txtIndirizzo.Minimum = CDec(1)
-        txtIndirizzo.Maximum = CDec(Max)
+        txtIndirizzo.Maximum = CDec(MaxRegister)
 
         'checkLunghezza
         checkBit()
@@ -243,7 +239,7 @@ Friend Class frmVariabili
             txtLunghezza.Value = CDec(1)
         End If
         'checkindirizzo
-        TT.SetToolTip(txtIndirizzo, ValAmmessi & "1-" & Max)
+        TT.SetToolTip(txtIndirizzo, ValAmmessi & "1-" & MaxRegister)
     End Sub
 
     ''' <summary>
