@@ -33,7 +33,7 @@ Namespace OPCUA.Server
             mLandadorServer = landadorServer
             ' Makes the New(context, node) override below the source of ids for child nodes the
             ' SDK creates, such as those built by Create with assignNodeIds set.
-            CType(SystemContext, SessionSystemContext).NodeIdFactory = Me
+            SystemContext.NodeIdFactory = Me
             ' Falls back to default settings when the application configuration has no
             ' LandadorServerConfiguration extension.
             mConfiguration = configuration.ParseExtension(Of LandadorServerConfiguration)()
@@ -256,7 +256,7 @@ Namespace OPCUA.Server
                 For i As Integer = 0 To segments.Length - 2
                     ' Folders are matched by SymbolicName among the current folder's children, the
                     ' same rule Find uses, so a path added here is found again by Find.
-                    node = (CType(lastParent, NodeState)).FindChildBySymbolicName(SystemContext, segments(i))
+                    node = lastParent.FindChildBySymbolicName(SystemContext, segments(i))
                     If node Is Nothing Then
                         node = createFolder(lastParent, pathfolds, segments(i))
                         AddPredefinedNode(SystemContext, node)
@@ -281,7 +281,7 @@ Namespace OPCUA.Server
             Dim lastParent As BaseInstanceState = mRoot
             Dim node As BaseInstanceState = Nothing
             For i As Integer = 0 To segments.Length - 1
-                node = (CType(lastParent, NodeState)).FindChildBySymbolicName(SystemContext, segments(i))
+                node = lastParent.FindChildBySymbolicName(SystemContext, segments(i))
                 If node Is Nothing Then
                     Return Nothing
                 End If
