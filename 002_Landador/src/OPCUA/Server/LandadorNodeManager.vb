@@ -130,10 +130,10 @@ Namespace OPCUA.Server
         End Sub
 
         ''' <summary>
-        ''' -1 is ValueRanks.Scalar.
+        ''' Adds a scalar variable.
         ''' </summary>
         Public Function AddVariable(path As String, datatype As BuiltInType, statusCode As StatusCode, timestamp As DateTime, accessType As AccessRights, description As String) As NodeState
-            Return AddVariable(path, datatype, -1, statusCode, timestamp, accessType, description)
+            Return AddVariable(path, datatype, ValueRanks.Scalar, statusCode, timestamp, accessType, description)
         End Function
         Public Function AddVariable(path As String,
                                     datatype As BuiltInType,
@@ -171,7 +171,7 @@ Namespace OPCUA.Server
                 Dim lastParent As BaseInstanceState = addFolders(segments)
 
                 Dim name = segments(segments.Length - 1)
-                Dim newProperty = createProperty(lastParent, path, name, datatype, -1, statusCode, timestamp, CByte(accessType), description)
+                Dim newProperty = createProperty(lastParent, path, name, datatype, ValueRanks.Scalar, statusCode, timestamp, CByte(accessType), description)
                 AddPredefinedNode(SystemContext, newProperty)
                 Return newProperty
             Else
