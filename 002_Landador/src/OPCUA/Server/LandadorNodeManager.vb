@@ -252,19 +252,19 @@ Namespace OPCUA.Server
             If segments.Length > 1 Then
                 Dim node As BaseInstanceState
 
-                Dim pathfolds = segments(0)
+                Dim folderPath = segments(0)
                 For i As Integer = 0 To segments.Length - 2
                     ' Folders are matched by SymbolicName among the current folder's children, the
                     ' same rule Find uses, so a path added here is found again by Find.
                     node = lastParent.FindChildBySymbolicName(SystemContext, segments(i))
                     If node Is Nothing Then
-                        node = createFolder(lastParent, pathfolds, segments(i))
+                        node = createFolder(lastParent, folderPath, segments(i))
                         AddPredefinedNode(SystemContext, node)
                     End If
                     lastParent = node
                     ' The prefix is extended even when the folder already existed, so the next
                     ' folder's id always matches its depth.
-                    pathfolds &= mSep & segments(i + 1)
+                    folderPath &= mSep & segments(i + 1)
                 Next
             End If
             Return lastParent
@@ -880,13 +880,13 @@ Namespace OPCUA.Server
 
 #Region "Overrides"
         Protected Overrides Function GetManagerHandle(context As ServerSystemContext, nodeId As NodeId, cache As IDictionary(Of NodeId, NodeState)) As NodeHandle
-            Static Multi As String = String.Empty
+            Static lastTrace As String = String.Empty
             ' Logs only when the request differs from the previous one, so repeated requests for
             ' the same NodeId produce one trace line. The Static local keeps its value between
             ' calls on this instance.
-            If Not Multi = Landador.Risorse.TestiOpcUa.RequestNodeID & nodeId.ToString Then
-                Multi = Landador.Risorse.TestiOpcUa.RequestNodeID & nodeId.ToString
-                ClientUtils.Logger.LogTrace(Multi)
+            If Not lastTrace = Landador.Risorse.TestiOpcUa.RequestNodeID & nodeId.ToString Then
+                lastTrace = Landador.Risorse.TestiOpcUa.RequestNodeID & nodeId.ToString
+                ClientUtils.Logger.LogTrace(lastTrace)
             End If
             SyncLock Lock
 
