@@ -85,8 +85,7 @@ Public Class ServerCtl
         With mSessionRows
             .Clear()
             For Each sessione As Opc.Ua.Server.Session In mSessionManager.GetSessions()
-                Dim sessionRow As New SessionRow(mServer, sessione)
-                .Add(sessionRow)
+                .Add(New SessionRow(mServer, sessione))
             Next
         End With
         bsSessionRow.ResetBindings(false)
