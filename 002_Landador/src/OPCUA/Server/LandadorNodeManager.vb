@@ -33,7 +33,7 @@ Namespace OPCUA.Server
             mLandadorServer = landadorServer
             ' Makes the New(context, node) override below the source of ids for child nodes the
             ' SDK creates, such as those built by Create with assignNodeIds set.
-            CType(SystemContext, SessionSystemContext).NodeIdFactory = Me
+            SystemContext.NodeIdFactory = Me
             ' Falls back to default settings when the application configuration has no
             ' LandadorServerConfiguration extension.
             mConfiguration = configuration.ParseExtension(Of LandadorServerConfiguration)()
@@ -130,10 +130,10 @@ Namespace OPCUA.Server
         End Sub
 
         ''' <summary>
-        ''' -1 is ValueRanks.Scalar.
+        ''' Adds a scalar variable.
         ''' </summary>
         Public Function AddVariable(path As String, datatype As BuiltInType, statusCode As StatusCode, timestamp As DateTime, accessType As AccessRights, description As String) As NodeState
-            Return AddVariable(path, datatype, -1, statusCode, timestamp, accessType, description)
+            Return AddVariable(path, datatype, ValueRanks.Scalar, statusCode, timestamp, accessType, description)
         End Function
         Public Function AddVariable(path As String,
                                     datatype As BuiltInType,
@@ -171,7 +171,7 @@ Namespace OPCUA.Server
                 Dim lastParent As BaseInstanceState = addFolders(segments)
 
                 Dim name = segments(segments.Length - 1)
-                Dim newProperty = createProperty(lastParent, path, name, datatype, -1, statusCode, timestamp, CByte(accessType), description)
+                Dim newProperty = createProperty(lastParent, path, name, datatype, ValueRanks.Scalar, statusCode, timestamp, CByte(accessType), description)
                 AddPredefinedNode(SystemContext, newProperty)
                 Return newProperty
             Else
@@ -252,19 +252,19 @@ Namespace OPCUA.Server
             If segments.Length > 1 Then
                 Dim node As BaseInstanceState
 
-                Dim pathfolds = segments(0)
+                Dim folderPath = segments(0)
                 For i As Integer = 0 To segments.Length - 2
                     ' Folders are matched by SymbolicName among the current folder's children, the
                     ' same rule Find uses, so a path added here is found again by Find.
-                    node = (CType(lastParent, NodeState)).FindChildBySymbolicName(SystemContext, segments(i))
+                    node = lastParent.FindChildBySymbolicName(SystemContext, segments(i))
                     If node Is Nothing Then
-                        node = createFolder(lastParent, pathfolds, segments(i))
+                        node = createFolder(lastParent, folderPath, segments(i))
                         AddPredefinedNode(SystemContext, node)
                     End If
                     lastParent = node
                     ' The prefix is extended even when the folder already existed, so the next
                     ' folder's id always matches its depth.
-                    pathfolds &= mSep & segments(i + 1)
+                    folderPath &= mSep & segments(i + 1)
                 Next
             End If
             Return lastParent
@@ -281,7 +281,7 @@ Namespace OPCUA.Server
             Dim lastParent As BaseInstanceState = mRoot
             Dim node As BaseInstanceState = Nothing
             For i As Integer = 0 To segments.Length - 1
-                node = (CType(lastParent, NodeState)).FindChildBySymbolicName(SystemContext, segments(i))
+                node = lastParent.FindChildBySymbolicName(SystemContext, segments(i))
                 If node Is Nothing Then
                     Return Nothing
                 End If
@@ -880,13 +880,13 @@ Namespace OPCUA.Server
 
 #Region "Overrides"
         Protected Overrides Function GetManagerHandle(context As ServerSystemContext, nodeId As NodeId, cache As IDictionary(Of NodeId, NodeState)) As NodeHandle
-            Static Multi As String = String.Empty
+            Static lastTrace As String = String.Empty
             ' Logs only when the request differs from the previous one, so repeated requests for
             ' the same NodeId produce one trace line. The Static local keeps its value between
             ' calls on this instance.
-            If Not Multi = Landador.Risorse.TestiOpcUa.RequestNodeID & nodeId.ToString Then
-                Multi = Landador.Risorse.TestiOpcUa.RequestNodeID & nodeId.ToString
-                ClientUtils.Logger.LogTrace(Multi)
+            If Not lastTrace = Landador.Risorse.TestiOpcUa.RequestNodeID & nodeId.ToString Then
+                lastTrace = Landador.Risorse.TestiOpcUa.RequestNodeID & nodeId.ToString
+                ClientUtils.Logger.LogTrace(lastTrace)
             End If
             SyncLock Lock
 
