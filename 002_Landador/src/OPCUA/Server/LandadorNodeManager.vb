@@ -151,7 +151,6 @@ Namespace OPCUA.Server
                 Dim segments() As String = path.Split(separators)
                 Dim parent As BaseInstanceState = addFolders(segments)
                 Dim name = segments(segments.Length - 1)
-                ' CByte throws OverflowException if the AccessRights value exceeds 255.
                 Dim newVariable = createVariable(parent, path, name, datatype, valueRank, statusCode, timestamp, CByte(accessType), description)
                 AddPredefinedNode(SystemContext, newVariable)
                 Return newVariable
