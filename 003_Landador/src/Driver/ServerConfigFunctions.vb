@@ -134,21 +134,21 @@ Friend Module ServerConfigFunctions
     End Function
 
     Public Function GetBaseAddresses(sc As ServerConfig) As Opc.Ua.StringCollection
-        Dim sc1 As Opc.Ua.StringCollection = New Opc.Ua.StringCollection()
+        Dim baseAddresses As Opc.Ua.StringCollection = New Opc.Ua.StringCollection()
 
         Dim address As String
         ' define the supported base addresses.
         If sc.TcpEnable Then
             address = "opc.tcp://localhost:" & sc.TcpPort.ToString() & "/Landador/ModbusSlave"
-            sc1.Add(address)
+            baseAddresses.Add(address)
         End If
 
         If sc.HttpsEnable Then
             address = "https://localhost:" & sc.HttpsPort.ToString() & "/Landador/ModbusSlave"
-            sc1.Add(address)
+            baseAddresses.Add(address)
         End If
 
-        Return sc1
+        Return baseAddresses
     End Function
 
 #Region "http reservation"
@@ -212,9 +212,9 @@ Friend Module ServerConfigFunctions
     Public Sub DeleteReservation()
         If Not UserUtils.IsAdministrator Then Exit Sub
 
-        Dim ur1 = findReservation("/Landador/ModbusSlave/")
-        If ur1 IsNot Nothing Then
-            ur1.Delete()
+        Dim ur = findReservation("/Landador/ModbusSlave/")
+        If ur IsNot Nothing Then
+            ur.Delete()
             ' The cache is cleared only when a reservation was actually found and deleted.
             mCurrentHttpReservation = String.Empty
         End If

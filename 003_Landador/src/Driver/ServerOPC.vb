@@ -222,9 +222,9 @@ Public Class ServerOPC : Implements IDisposable
     End Sub
 
     Private Sub mTimer_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles mTimer.Elapsed
-        Dim ss As Integer = Me.mServer.CurrentInstance.SessionManager.GetSessions.Count
-        If ss <> CInt(mVariableClientConnected.Value) Then
-            mVariableClientConnected.Value = ss
+        Dim sessionCount As Integer = Me.mServer.CurrentInstance.SessionManager.GetSessions.Count
+        If sessionCount <> CInt(mVariableClientConnected.Value) Then
+            mVariableClientConnected.Value = sessionCount
         End If
     End Sub
 
