@@ -619,10 +619,8 @@ Friend MustInherit Class LandadorAppBase
   ''' reads mServiceSetting, so it must follow the restore.
   ''' </summary>
   Friend Overridable Sub InitService(ByVal isSoftwareLicense As Boolean, ByVal isHardwareLicense As Boolean)
-    Dim nomeLog As String = "Service Log"
-    Dim nomeFile As String = FileLogSrv
     mServiceSetting = ServiceSettings.RestoreOrEmpty(FileImpostazioniSrv)
-    mServiceLogger = New Log(nomeLog, nomeFile)
+    mServiceLogger = New Log("Service Log", FileLogSrv)
     If Not mServiceSetting.SettingsServiceLog Is Nothing Then
       mServiceLogger.Impostazioni = mServiceSetting.SettingsServiceLog
     Else

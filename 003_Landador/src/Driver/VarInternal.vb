@@ -141,15 +141,13 @@ Public Class VarInternal
     Public ReadOnly Property Datatype As ProtocolDataType
         Get
             'nb qui riconverte il tipo di dato in base a quello che contiene nella sorgente dati
-            Dim dt = modMain.LandadorApplication.GetDataType(mValue)
-            Return dt
+            Return modMain.LandadorApplication.GetDataType(mValue)
         End Get
     End Property
     Public ReadOnly Property TipoDatiToString As String Implements IVariable.TipoDatiToString
         Get
             'nb qui riconverte il tipo di dato in base a quello che contiene nella sorgente dati
-            Dim dt = modMain.LandadorApplication.GetDataType(mValue)
-            Return dt.ToString
+            Return modMain.LandadorApplication.GetDataType(mValue).ToString
         End Get
     End Property
 
@@ -167,8 +165,7 @@ Public Class VarInternal
             Return False
         End If
         Dim p = CType(mParent, IParentObject)
-        Dim ret = p.WriteVarInternal(Me, newValue)
-        Return ret
+        Return p.WriteVarInternal(Me, newValue)
     End Function
 
     ''' <summary>

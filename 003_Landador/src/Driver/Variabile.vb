@@ -129,8 +129,7 @@ Namespace Driver
 
         ReadOnly Property TipoDatiToString As String Implements IVariable.TipoDatiToString
             Get
-                Dim tipo_dati As String = mModbusVar.DataTypeToString
-                Return tipo_dati
+                Return mModbusVar.DataTypeToString
             End Get
         End Property
 
