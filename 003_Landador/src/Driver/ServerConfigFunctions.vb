@@ -241,10 +241,10 @@ Friend Module ServerConfigFunctions
 
         With sc
             If .HttpsEnable Then
-                ports.Add(CInt(.HttpsPort))
+                ports.Add(.HttpsPort)
             End If
             If .TcpEnable Then
-                ports.Add(CInt(.TcpPort))
+                ports.Add(.TcpPort)
             End If
         End With
 
