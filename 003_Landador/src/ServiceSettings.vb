@@ -10,7 +10,7 @@ Public Class ServiceSettings
   Private mSettingsServiceLog As ImpostazioniLog
   Private mProjectFile As String = String.Empty
   Private mExitWithNoClient As Boolean = False
-  Private mLanguage As Languages = 0
+  Private mLanguage As Languages = Languages.Italiano
 
   Public Property StartChannelOnStart() As Boolean
     Get
