@@ -145,8 +145,8 @@ Friend MustInherit Class LandadorAppBase
     Get
       Return mModificato
     End Get
-    Set(ByVal tmp As Boolean)
-      mModificato = tmp
+    Set(ByVal value As Boolean)
+      mModificato = value
       mFormMain?.SetText()
     End Set
   End Property
@@ -155,8 +155,8 @@ Friend MustInherit Class LandadorAppBase
     Get
       Return mDriverAvviato
     End Get
-    Set(ByVal tmp As Boolean)
-      mDriverAvviato = tmp
+    Set(ByVal value As Boolean)
+      mDriverAvviato = value
     End Set
   End Property
 
@@ -259,8 +259,8 @@ Friend MustInherit Class LandadorAppBase
     Get
       Return mProgetto
     End Get
-    Set(ByVal tmp As Driver.Project)
-      mProgetto = tmp
+    Set(ByVal value As Driver.Project)
+      mProgetto = value
     End Set
   End Property
 
