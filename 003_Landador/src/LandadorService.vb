@@ -72,11 +72,11 @@ Friend Class LandadorService
 
 #Region "Costruttore"
 
-  Public Sub New(ByVal landadorApplication As LandadorApplication)
+  Public Sub New(ByVal ma As LandadorApplication)
     MyBase.AutoLog = False
     MyBase.CanShutdown = True
     MyBase.ServiceName = "ModbusSlaveUAService"
-    mLandadorApplication = landadorApplication
+    mLandadorApplication = ma
   End Sub
 
 #End Region

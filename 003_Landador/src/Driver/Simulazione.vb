@@ -18,10 +18,10 @@ Namespace Driver
 
         Private ReadOnly mTarget As ISynchronizeInvoke
 
-        Public Sub New(ByVal landadorApplication As LandadorApplication)
+        Public Sub New(ByVal ma As LandadorApplication)
             tmrPolling = New System.Timers.Timer(MsTimerPolling)
-            mLandadorApplication = landadorApplication
-            mTarget = landadorApplication.FormMain
+            mLandadorApplication = ma
+            mTarget = ma.FormMain
         End Sub
 
         Private Sub tmrPolling_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrPolling.Elapsed
