@@ -566,8 +566,8 @@ Class frmMain
 #Region " Funzioni e routine private "
 
     Private Sub btnServiceLogOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnServiceLogOptions.Click
-        Dim tmp As New Log("Log del servizio", False)
-        With tmp
+        Dim serviceLog As New Log("Log del servizio", False)
+        With serviceLog
             .Impostazioni = Me.mServiceSetting.SettingsServiceLog
             If .ShowSettingForm(Me, Nothing, True, True, True, True, True, True) = Windows.Forms.DialogResult.OK Then
                 Me.mServiceSetting.SettingsServiceLog = .Impostazioni
