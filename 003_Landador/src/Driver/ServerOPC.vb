@@ -307,7 +307,7 @@ Public Class ServerOPC : Implements IDisposable
             With .ApplicationCertificate
                 .StoreType = CertificateStoreType.Directory
                 .StorePath = "%ProgramData%\{0}\CertificateStores\PrivateKeys".FormatWith("Landador")
-                .SubjectName = "CN={0}, C=IT, S=Italy, O={1}, DC={2}".FormatWith("Landador OPC Server UA Modbus Slave", "Landador", Opc.Ua.Utils.GetHostName())
+                .SubjectName = "CN={0}, C=IT, S=Italy, O={1}, DC={2}".FormatWith(ApplicationName, "Landador", Opc.Ua.Utils.GetHostName())
             End With
 
             With .TrustedIssuerCertificates
